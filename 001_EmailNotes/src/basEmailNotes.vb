@@ -911,13 +911,13 @@ GetENProcessedItemProperty_Exit:
                 Try
                     If intRespond = 1 Then
                         Application.DoEvents()
-                        rtfNewMail = oMail.Reply() 'Create the new email with subject and recipients
+                        rtfNewMail = CType(oMail, Outlook._MailItem).Reply() 'Create the new email with subject and recipients
                     ElseIf intRespond = 2 Then
                         Application.DoEvents()
-                        rtfNewMail = oMail.ReplyAll() 'Create the new email with subject and recipients
+                        rtfNewMail = CType(oMail, Outlook._MailItem).ReplyAll() 'Create the new email with subject and recipients
                     ElseIf intRespond = 3 Then
                         Application.DoEvents()
-                        rtfNewMail = oMail.Forward() 'Create the new email with subject and recipients
+                        rtfNewMail = CType(oMail, Outlook._MailItem).Forward() 'Create the new email with subject and recipients
                     End If
 
                 Catch ex As Exception
@@ -1973,7 +1973,7 @@ ViewDriver_Error:
 
             If Err.Number Then Err.Clear()
 
-            tmpExplorer.Activate()
+            CType(tmpExplorer, Outlook._Explorer).Activate()
             tmpExplorer.WindowState = Outlook.OlWindowState.olMaximized
             tmpExplorer.WindowState = Outlook.OlWindowState.olNormalWindow
         End If
