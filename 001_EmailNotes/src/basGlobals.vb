@@ -197,13 +197,26 @@ ErrHandler:
         Dim strOpNul As String = ""
         ShellExecute(GetForegroundWindow, strOpOpen, strURL, strOpNul, strOpNul, 1)
     End Sub
+    ''' <summary>
+    ''' An HTTP GET that returns the reply's text, or "" when no answer comes.
+    ''' </summary>
+    Public Function zOpenURL(ByVal strURL As String) As String
+        Dim objWeb As New System.Net.WebClient
+        Try
+            Return objWeb.DownloadString(strURL)
+        Catch ex As Exception
+            Return ""
+        Finally
+            objWeb.Dispose()
+        End Try
+    End Function
 
     Public Function SendToMailRecipient() As Boolean
         On Error Resume Next
         Err.Clear()
         ' ActiveInspector is Nothing when no item window is open, and this call then raises. The
         ' function returns True exactly when activation failed.
-        golApp.ActiveInspector().Activate()
+        CType(golApp.ActiveInspector(), Outlook._Inspector).Activate()
         If Err.Number <> 0 Then
             SendToMailRecipient = True
         Else
@@ -225,6 +238,13 @@ ErrHandler:
     End Function
     Public Function App_Revision() As String
         Return CStr(FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly().Location).ProductBuildPart)
+    End Function
+    ''' <summary>
+    ''' Major.Minor.Revision with the revision in four digits, the form clsActivation.IsVersionGreater
+    ''' reads, so the running version is never greater than itself.
+    ''' </summary>
+    Public Function GetApplicationVersion() As String
+        Return App_Major() & "." & App_Minor() & "." & Format(CInt(App_Revision()), "0000")
     End Function
     Public Sub ShowHelp(ByVal ctl As Object)
         ' The help file is read from the folder that holds this add-in's assembly.
@@ -1125,7 +1145,7 @@ ErrHandler:
         On Error Resume Next
         For Each objWrapper In gcolStoreWrap
             KillStore(objWrapper.Key, objWrapper)
-            gcolStoreWrap.Remove(objWrapper.Key)
+            gcolStoreWrap.Remove(CStr(objWrapper.Key))
         Next objWrapper
 ExitHere:
         On Error GoTo 0

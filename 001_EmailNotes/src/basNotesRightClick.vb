@@ -118,7 +118,7 @@ Module basNotesRightClick
     Public Sub SetFontValues(ByVal tb As System.Windows.Forms.TextBox)
         'Initialize the Font Face and Font Size values
 
-        logLineAdd("SetFontValues")
+        logLineAdd("SetFontValues", 0)
         On Error GoTo SetFontValues_Error
 
         Dim strFontFace As String
@@ -172,7 +172,7 @@ SetFontValues_Error:
     Public Sub ChangeNoteColor(ByVal lngColorValue As Long, ByVal objForm As Object)
         'Change the note color
 
-        logLineAdd("ChangeNoteColor")
+        logLineAdd("ChangeNoteColor", 0)
         On Error GoTo ChangeNoteColor_Error
 
         Dim ctrl As System.Windows.Forms.Control

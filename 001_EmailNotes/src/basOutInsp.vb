@@ -86,4 +86,15 @@ Module basOutInsp
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The wrapper whose inspector is the ribbon's window (IRibbonControl.Context), or Nothing.
+    ''' </summary>
+    Public Function FindOutlookInspector(ByVal objContext As Object) As clsInspWrap
+        Dim objInspWrap As clsInspWrap
+        For Each objInspWrap In g_colInspWrap
+            If objInspWrap.Inspector Is objContext Then Return objInspWrap
+        Next
+        Return Nothing
+    End Function
+
 End Module

@@ -14,7 +14,7 @@ Module basPreInitializeSetup
         Dim strArray(,) As String
         'This function will check if pre-setup information exists in the registry
         'If it does, copy the registry information so the program will be ready to use
-        logLineAdd("InitializeSetup")
+        logLineAdd("InitializeSetup", 0)
         On Error GoTo InitializeSetup_Error
 
         sKeyName = "SOFTWARE\Veldebex\EmailNotes"

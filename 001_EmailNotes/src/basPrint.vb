@@ -39,7 +39,7 @@ Module basPrint
         Dim strPrintString As String = ""
 
         strHeader = ""
-        logLineAdd("PrintEmailNotes")
+        logLineAdd("PrintEmailNotes", 0)
 
         On Error GoTo ErrHandler
 
@@ -231,7 +231,7 @@ ErrLabel:
         Dim intPos1 As Integer
         Dim intPos2 As Integer = 0
 
-        logLineAdd("GetLastIndexOfBodyTag")
+        logLineAdd("GetLastIndexOfBodyTag", 0)
 
         Try
             ' UCase does not change the length, so positions found in the upper-cased copy still
@@ -255,7 +255,7 @@ ErrLabel:
 
         Dim lngPos As Long = 0
 
-        logLineAdd("GetFirstIndexOfEndBodyTag")
+        logLineAdd("GetFirstIndexOfEndBodyTag", 0)
 
         Try
             lngPos = InStr(UCase(strContent), "</BODY", CompareMethod.Text)
@@ -274,7 +274,7 @@ ErrLabel:
 
         Dim objSafeMailItem As Object
 
-        logLineAdd("GetHTMLBodyOfEmail")
+        logLineAdd("GetHTMLBodyOfEmail", 0)
 
         On Error GoTo ErrHandler
 
@@ -312,7 +312,7 @@ ErrHandler:
         Dim lngWindHwnd As IntPtr
         Dim lngPrintDialWin As IntPtr = New IntPtr(-1)
 
-        logLineAdd("PrintEmailNotesWithWord")
+        logLineAdd("PrintEmailNotesWithWord", 0)
 
         On Error GoTo ErrHandler
 
@@ -426,7 +426,7 @@ ErrHandler:
 
         Dim WObj As Object
 
-        logLineAdd("IsWordAvailable")
+        logLineAdd("IsWordAvailable", 0)
 
         On Error Resume Next
 
@@ -451,7 +451,7 @@ ErrHandler:
 
     Public Sub ENFrmLockButtons(ByRef frmEmailNote As frmEmailNote)
 
-        logLineAdd("ENFrmLockButtons")
+        logLineAdd("ENFrmLockButtons", 0)
 
         On Error GoTo ErrHandler
 
@@ -478,7 +478,7 @@ ErrHandler:
 
     Public Sub ENFrmUnlockButtons(ByVal blnDeleteBtnEnb As Boolean, ByRef frmEmailNote As frmEmailNote)
 
-        logLineAdd("ENFrmUnlockButtons")
+        logLineAdd("ENFrmUnlockButtons", 0)
 
         On Error GoTo ErrHandler
 

@@ -587,7 +587,7 @@ CBB_ENForward_Click_Error:
         EmailNotesButtonClicked(ClickedFrom.Inspector, False)
 
         ' Explorer changes
-        m_objInsp.Activate()
+        CType(m_objInsp, Outlook._Inspector).Activate()
     End Sub
 
     Private Sub gcmdEmailNotesHelp_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles gcmdEmailNotesHelp.Click
