@@ -18,7 +18,7 @@ Private strVersionNotNotify As String
 Private strNotNotify As String
 Private strVersionMessage As String
 Private strRegistryInitialise As String
-Private frmDownload As New frmDownload
+Friend frmDownload As New frmDownload
 Private strAppTitle As String
 Private strAppVersion As String
 

@@ -1719,10 +1719,11 @@ L1:
 
     ''' <summary>
     ''' Wraps plain text in a page whose paragraph class is DefaultNoteFormat, using the configured
-    ''' font, size and form colour. CRLF becomes &lt;br/&gt;. On failure only the line breaks are
-    ''' converted, with no page around them.
+    ''' font, size and form colour. The text is HTML-escaped and CRLF becomes &lt;br/&gt;. On failure
+    ''' only the escaped text with its line breaks converted is returned, with no page around it.
     ''' </summary>
-    Private Function ConvertToHTML(ByVal strPlainText As String) As String
+    Friend Function ConvertToHTML(ByVal strPlainText As String) As String
+        strPlainText = System.Net.WebUtility.HtmlEncode(strPlainText)
         Try
             ConvertToHTML = "<html>" & vbCrLf & vbCrLf & _
                        "<head>" & vbCrLf & _
