@@ -1,0 +1,131 @@
+' Stand-in for Outlook's program (not Outlook): the start of stubs/OutlookHost. It loads the mailbox
+' (the one saved at the last close, else the sample beside the program), loads the EmailNotes add-in
+' the way Outlook loads a COM add-in (OnConnection, CTPFactoryAvailable, GetCustomUI,
+' OnStartupComplete; OnBeginShutdown and OnDisconnection at the close), docks the task panes the
+' add-in creates in the windows they belong to, and saves the whole mailbox when the main window
+' closes. StartOutlook and StopOutlook show no window, so tests drive the same start.
+Imports Microsoft.Office.Core
+Imports Extensibility
+Imports Outlook = Microsoft.Office.Interop.Outlook
+
+Public Module basHost
+
+    Public Const HOST_TITLE As String = "Outlook stand-in"
+    Public g_objApp As Outlook.Application
+    ''' <summary>The add-in, created by its ProgId as Outlook creates it.</summary>
+    Public g_objConnect As Object
+    ''' <summary>What GetCustomUI returned, and the IRibbonUI given to that XML's onLoad, per ribbon ID.</summary>
+    Public ReadOnly g_colRibbonXml As New Dictionary(Of String, String)
+    Public ReadOnly g_colRibbonUI As New Dictionary(Of String, RibbonUI)
+    Private WithEvents m_objFactory As CTPFactory
+    Private ReadOnly m_colPanes As New List(Of CustomTaskPane)
+    ''' <summary>The form that shows each Outlook window (explorer or inspector).</summary>
+    Private ReadOnly m_colForms As New Dictionary(Of Object, Form)
+    Private m_arrCustom As Array
+
+    Sub Main()
+        Application.EnableVisualStyles()
+        Try
+            Application.Run(New frmExplorer(StartOutlook(If(File.Exists(MailboxFile()), MailboxFile(), SampleFile()))))
+        Catch ex As Exception
+            MsgBox("Error " & Err.Number & ": " & ex.Message, vbCritical, "Start - " & HOST_TITLE)
+        End Try
+    End Sub
+
+    ''' <summary>The mailbox saved at the last close, in the user's profile.</summary>
+    Public Function MailboxFile() As String
+        Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".emailnotes-outlook", "mailbox.xml")
+    End Function
+
+    ''' <summary>The sample mailbox shipped beside the program.</summary>
+    Public Function SampleFile() As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleMailbox.xml")
+    End Function
+
+    ''' <summary>
+    ''' Outlook's start, without a window: the mailbox from the file, one explorer on the Inbox, then
+    ''' the add-in connected as a COM add-in. Returns the explorer.
+    ''' </summary>
+    Public Function StartOutlook(ByVal strMailbox As String) As Outlook.Explorer
+        g_colRibbonXml.Clear()
+        g_colRibbonUI.Clear()
+        m_colPanes.Clear()
+        g_objApp = New Outlook.Application
+        g_objApp.Session.LoadFrom(strMailbox)
+        Dim objExpl As Outlook.Explorer = g_objApp.Explorers.Add(g_objApp.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox))
+        m_objFactory = New CTPFactory
+        g_objConnect = CreateObject("EmailNotes.Connect")
+        CType(g_objConnect, IDTExtensibility2).OnConnection(g_objApp, ext_ConnectMode.ext_cm_Startup, New COMAddIn("EmailNotes.Connect"), m_arrCustom)
+        CType(g_objConnect, ICustomTaskPaneConsumer).CTPFactoryAvailable(m_objFactory)
+        RibbonXml("Microsoft.Outlook.Explorer")
+        CType(g_objConnect, IDTExtensibility2).OnStartupComplete(m_arrCustom)
+        Return objExpl
+    End Function
+
+    ''' <summary>Outlook's close: its windows closed, the add-in disconnected, the mailbox saved.</summary>
+    Public Sub StopOutlook(ByVal strSaveTo As String)
+        g_objApp.Quit()
+        CType(g_objConnect, IDTExtensibility2).OnBeginShutdown(m_arrCustom)
+        CType(g_objConnect, IDTExtensibility2).OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, m_arrCustom)
+        Directory.CreateDirectory(Path.GetDirectoryName(strSaveTo))
+        g_objApp.Session.SaveTo(strSaveTo)
+    End Sub
+
+    ''' <summary>
+    ''' The add-in's ribbon XML for the ribbon ID ("" for none), asked once per ID as Office does; the
+    ''' XML's onLoad callback then gets the IRibbonUI of that ribbon.
+    ''' </summary>
+    Public Function RibbonXml(ByVal strRibbonID As String) As String
+        If Not g_colRibbonXml.ContainsKey(strRibbonID) Then
+            g_colRibbonXml(strRibbonID) = CType(g_objConnect, IRibbonExtensibility).GetCustomUI(strRibbonID) & ""
+            g_colRibbonUI(strRibbonID) = New RibbonUI
+            If g_colRibbonXml(strRibbonID) <> "" Then
+                Dim strOnLoad As String = XElement.Parse(g_colRibbonXml(strRibbonID)).@onLoad
+                If strOnLoad <> "" Then CallByName(g_objConnect, strOnLoad, CallType.Method, g_colRibbonUI(strRibbonID))
+            End If
+        End If
+        Return g_colRibbonXml(strRibbonID)
+    End Function
+
+    ''' <summary>Ties a form to the Outlook window it shows: the window's task panes dock in it.</summary>
+    Public Sub HostWindow(ByVal frm As Form, ByVal objWindow As Object)
+        m_colForms(objWindow) = frm
+        For Each objPane As CustomTaskPane In m_colPanes.Where(Function(p) p.Window Is objWindow)
+            DockPane(frm, objPane)
+        Next
+        AddHandler frm.FormClosed, Sub()
+                                       m_colForms.Remove(objWindow)
+                                       m_colPanes.RemoveAll(Function(p) p.Window Is objWindow)
+                                   End Sub
+    End Sub
+
+    Private Sub m_objFactory_PaneCreated(ByVal Pane As CustomTaskPane) Handles m_objFactory.PaneCreated
+        m_colPanes.Add(Pane)
+        If m_colForms.ContainsKey(Pane.Window) Then DockPane(m_colForms(Pane.Window), Pane)
+    End Sub
+
+    ''' <summary>
+    ''' Docks the pane's control (shown, as Office shows it) at the right of the form under the pane's
+    ''' title and a close button; the dock follows the pane's Visible and Width.
+    ''' </summary>
+    Private Sub DockPane(ByVal frm As Form, ByVal objPane As CustomTaskPane)
+        Dim pnlPane As New Panel With {.Dock = DockStyle.Right, .Width = objPane.Width, .Visible = objPane.Visible}
+        Dim lblTitle As New Label With {.Text = objPane.Title, .Dock = DockStyle.Top, .Height = 22, .TextAlign = ContentAlignment.MiddleLeft}
+        Dim cmdClose As New Button With {.Text = "X", .Dock = DockStyle.Right, .Width = 22, .FlatStyle = FlatStyle.Flat}
+        Dim ctlContent As Control = CType(objPane.ContentControl, Control)
+        ctlContent.Dock = DockStyle.Fill
+        ctlContent.Visible = True
+        lblTitle.Controls.Add(cmdClose)
+        pnlPane.Controls.AddRange({ctlContent, lblTitle})
+        frm.Controls.Add(pnlPane)
+        ' Docking lays out the last control first: the ribbon spans the window, the list fills what is left.
+        pnlPane.BringToFront()
+        frm.Controls.OfType(Of Control)().First(Function(c) c.Dock = DockStyle.Fill).BringToFront()
+        AddHandler cmdClose.Click, Sub() objPane.Visible = False
+        AddHandler objPane.Changed, Sub()
+                                        pnlPane.Visible = objPane.Visible
+                                        pnlPane.Width = objPane.Width
+                                    End Sub
+    End Sub
+
+End Module
