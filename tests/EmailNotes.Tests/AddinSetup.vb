@@ -1,45 +1,42 @@
-Imports Microsoft.Office.Core
-Imports Extensibility
+Imports OutlookHost
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' A fresh start of Outlook (the stand-in) with the add-in, done the way Outlook loads a COM add-in:
-''' the add-in's settings cleared, a new mailbox with one explorer on the Inbox, then OnConnection,
-''' CTPFactoryAvailable, GetCustomUI and OnStartupComplete on a new EmailNotes.Connect. The start-up
-''' evaluation screen is answered with its Try button. Dispose shuts the add-in down and closes the
-''' explorer.
+''' A fresh start of Outlook with the add-in, through the host's own start (OutlookHost.StartOutlook:
+''' a new mailbox with one explorer on the Inbox, then OnConnection, CTPFactoryAvailable, the
+''' explorer ribbon and OnStartupComplete) on a fresh profile; the inspector ribbons are asked too.
+''' The start-up evaluation screen is answered with its Try button. Dispose is Outlook's close.
 ''' </summary>
 Public Class AddinSetup
     Implements IDisposable
 
-    Public ReadOnly OutlookApp As New Outlook.Application
-    Public ReadOnly CTPFactory As New CTPFactory
+    Public ReadOnly OutlookApp As Outlook.Application
     Public ReadOnly Explorer As Outlook.Explorer
     Public ReadOnly Connect As EmailNotes.Connect
-    Private m_Custom As Array
 
     Public Sub New()
+        ClearProfile()
+        Using tmrTry As Timer = AnswerDialog(Of frmEvalVersion)(Sub(frm) frm.cmdTry.PerformClick())
+            Explorer = StartOutlook("")
+        End Using
+        OutlookApp = g_objApp
+        Connect = g_objConnect
+        RibbonXml("Microsoft.Outlook.Mail.Read")
+        RibbonXml("Microsoft.Outlook.Mail.Compose")
+    End Sub
+
+    ''' <summary>
+    ''' The add-in's settings cleared and its once-a-process flags reset, as for a new user's first start.
+    ''' </summary>
+    Public Shared Sub ClearProfile()
         Try
             DeleteSetting(gAppName)
         Catch ex As ArgumentException
         End Try
-        ' A new Outlook process starts with these flags clear.
         gLicenseLoaded = False
         gStartUpScreensShows = False
-
-        OutlookApp.Session.LoadFrom("")
-        Explorer = OutlookApp.Explorers.Add(OutlookApp.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox))
-        Connect = CreateObject("EmailNotes.Connect")
-        Using tmrTry As Timer = AnswerDialog(Of frmEvalVersion)(Sub(frm) frm.cmdTry.PerformClick())
-            Connect.OnConnection(OutlookApp, ext_ConnectMode.ext_cm_Startup, New COMAddIn("EmailNotes.Connect"), m_Custom)
-        End Using
-        Connect.CTPFactoryAvailable(CTPFactory)
-        For Each strRibbonID As String In {"Microsoft.Outlook.Explorer", "Microsoft.Outlook.Mail.Read", "Microsoft.Outlook.Mail.Compose"}
-            Connect.GetCustomUI(strRibbonID)
-        Next
-        Connect.OnStartupComplete(m_Custom)
     End Sub
 
     ''' <summary>
@@ -61,9 +58,9 @@ Public Class AddinSetup
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Connect.OnBeginShutdown(m_Custom)
-        Connect.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, m_Custom)
-        CType(Explorer, Outlook._Explorer).Close()
+        Dim strSaved As String = IO.Path.GetTempFileName()
+        StopOutlook(strSaved)
+        IO.File.Delete(strSaved)
     End Sub
 
 End Class

@@ -11,12 +11,7 @@ Public Class HostTests
     Public Sub StartWrapsTheExplorerWithPaneAndRibbon()
         Dim objExpl As Outlook.Explorer
         Dim strSaved As String = IO.Path.Combine(IO.Path.GetTempPath(), "HostTests-mailbox.xml")
-        Try
-            DeleteSetting(gAppName)
-        Catch ex As ArgumentException
-        End Try
-        gLicenseLoaded = False
-        gStartUpScreensShows = False
+        AddinSetup.ClearProfile()
         Using tmrTry As Timer = AddinSetup.AnswerDialog(Of frmEvalVersion)(Sub(frm) frm.cmdTry.PerformClick())
             objExpl = StartOutlook(SampleFile())
         End Using
