@@ -1,8 +1,9 @@
 ' Stand-in for Outlook's program (not Outlook): the main window (the explorer) of stubs/OutlookHost:
-' the folder tree, the items of the current folder in the columns of its view, the host's New Mail
-' and Delete, the add-in's ribbon and its task panes at the right. Selecting raises SelectionChange,
-' changing folder FolderSwitch, focus Activate; right-click raises ItemContextMenuDisplay and shows
-' the menu; double-click opens the item in an inspector. Closing it closes Outlook.
+' the folder tree, the items of the current folder in the columns of its view, the host's New Mail,
+' Delete, Copy and Move, the add-in's ribbon and its task panes at the right. Selecting raises
+' SelectionChange, changing folder FolderSwitch, focus Activate; right-click raises
+' ItemContextMenuDisplay and shows the menu; double-click opens the item in an inspector. Closing it
+' closes Outlook.
 Imports Microsoft.Office.Core
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
@@ -16,6 +17,8 @@ Public Class frmExplorer
     Private WithEvents lvItems As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .HideSelection = False}
     Private WithEvents cmdNewMail As New ToolStripButton("New Mail")
     Private WithEvents cmdDelete As New ToolStripButton("Delete")
+    Private WithEvents cmdCopy As New ToolStripButton("Copy")
+    Private ReadOnly cmdMove As New ToolStripDropDownButton("Move")
     Private ReadOnly mnuContext As New ContextMenuStrip
     Private ReadOnly m_colNodes As New Dictionary(Of Outlook.MAPIFolder, TreeNode)
     ''' <summary>The host's own commands on the item context menu.</summary>
@@ -28,7 +31,7 @@ Public Class frmExplorer
         m_colInspectors = g_objApp.Inspectors
         Size = New Size(1200, 800)
         Dim tsRibbon As New ToolStrip
-        tsRibbon.Items.AddRange({cmdNewMail, cmdDelete})
+        tsRibbon.Items.AddRange({cmdNewMail, cmdDelete, cmdCopy, cmdMove})
         Controls.AddRange({lvItems, New Splitter With {.Dock = DockStyle.Left}, tvFolders, tsRibbon})
         m_Ribbon = New clsRibbon(tsRibbon, "Microsoft.Outlook.Explorer", objExpl)
         AddFolder(tvFolders.Nodes, g_objApp.Session.Folders(1))
@@ -40,6 +43,7 @@ Public Class frmExplorer
     Private Sub AddFolder(ByVal colNodes As TreeNodeCollection, ByVal objFolder As Outlook.MAPIFolder)
         m_colNodes(objFolder) = colNodes.Add(objFolder.Name)
         m_colNodes(objFolder).Tag = objFolder
+        cmdMove.DropDownItems.Add(objFolder.Name, Nothing, Sub() MoveSelected(objFolder))
         For Each objSub As Outlook.MAPIFolder In objFolder.Folders
             AddFolder(m_colNodes(objFolder).Nodes, objSub)
         Next
@@ -105,6 +109,11 @@ Public Class frmExplorer
         If Not m_blnFilling AndAlso e.Node.Tag IsNot m_objExpl.CurrentFolder Then m_objExpl.CurrentFolder = CType(e.Node.Tag, Outlook.MAPIFolder)
     End Sub
 
+    ''' <summary>Outlook's Quit (or the add-in) closed the explorer: its window closes too.</summary>
+    Private Sub m_objExpl_Close() Handles m_objExpl.Close
+        Close()
+    End Sub
+
     Private Sub m_objExpl_FolderSwitch() Handles m_objExpl.FolderSwitch
         ShowFolder()
     End Sub
@@ -125,9 +134,23 @@ Public Class frmExplorer
 
     ''' <summary>Moves the selected items to Deleted Items; there, deletes them for good.</summary>
     Private Sub DeleteSelected()
+        ForEachSelected(Sub(objItem) objItem.Delete())
+    End Sub
+
+    ''' <summary>Outlook's Move to Folder: moves the selected items to the folder.</summary>
+    Private Sub MoveSelected(ByVal objFolder As Outlook.MAPIFolder)
+        ForEachSelected(Sub(objItem) objItem.Move(objFolder))
+    End Sub
+
+    ''' <summary>Outlook's Copy and Paste: a copy of each selected item in the same folder.</summary>
+    Private Sub cmdCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCopy.Click
+        ForEachSelected(Sub(objItem) objItem.Copy())
+    End Sub
+
+    Private Sub ForEachSelected(ByVal actItem As Action(Of Object))
         SyncSelection()
         For Each lviItem As ListViewItem In lvItems.SelectedItems.Cast(Of ListViewItem)().ToList()
-            lviItem.Tag.Delete()
+            actItem(lviItem.Tag)
         Next
         FillList()
     End Sub

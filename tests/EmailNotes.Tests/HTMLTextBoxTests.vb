@@ -28,15 +28,17 @@ Public Class HTMLTextBoxTests
     End Sub
 
     ''' <summary>
-    ''' A new mail whose note, typed into an editor, is saved the way TaskPane.Save saves it.
+    ''' A new mail (or the mail given) whose note, typed into an editor, is saved the way TaskPane.Save saves it.
     ''' </summary>
-    Friend Shared Function MailWithNote(ByVal objApp As Outlook.Application, ByVal strNote As String) As Outlook.MailItem
-        Dim objMail As Outlook.MailItem = objApp.CreateItem(Outlook.OlItemType.olMailItem)
+    Friend Shared Function MailWithNote(ByVal objApp As Outlook.Application, ByVal strNote As String, Optional ByVal objMail As Outlook.MailItem = Nothing) As Outlook.MailItem
         Dim objNote As New clsEmailNotes
         Dim objEditor As New HTMLTextBox
 
-        objMail.Subject = "Note test " & Guid.NewGuid.ToString
-        objMail.Save()
+        If objMail Is Nothing Then
+            objMail = objApp.CreateItem(Outlook.OlItemType.olMailItem)
+            objMail.Subject = "Note test " & Guid.NewGuid.ToString
+            objMail.Save()
+        End If
         objNote.Find(objMail, False, False, "")
         objEditor.wbHTMLTextBox.Text = strNote
         objNote.EmailsAdd(objMail)
