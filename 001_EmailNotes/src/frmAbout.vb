@@ -41,10 +41,10 @@ Public Class frmAbout
     ' The saved UnRegisterKey is kept only while the copy is unregistered and is cleared
     ' otherwise. And does not short-circuit, so IsRegistered is read even when the setting is
     ' empty.
-    strResults = GetSetting("addins4office", "0x5419356251", "UnRegisterKey", "")
+    strResults = GetSetting("zenrono", "0x5419356251", "UnRegisterKey", "")
     If strResults <> "" And Not clsArmCopy.IsRegistered Then
     Else
-      Call SaveSetting("addins4office", "0x5419356251", "UnRegisterKey", "")
+      Call SaveSetting("zenrono", "0x5419356251", "UnRegisterKey", "")
     End If
 
     Me.Text = "About " & g_AppTitle

@@ -109,9 +109,12 @@ Public Class frmExplorer
         If Not m_blnFilling AndAlso e.Node.Tag IsNot m_objExpl.CurrentFolder Then m_objExpl.CurrentFolder = CType(e.Node.Tag, Outlook.MAPIFolder)
     End Sub
 
-    ''' <summary>Outlook's Quit (or the add-in) closed the explorer: its window closes too.</summary>
+    ''' <summary>
+    ''' Outlook's Quit closed the explorer: its window closes, once the command that quit (maybe
+    ''' inside a dialog) has returned to the window's message loop.
+    ''' </summary>
     Private Sub m_objExpl_Close() Handles m_objExpl.Close
-        Close()
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
     Private Sub m_objExpl_FolderSwitch() Handles m_objExpl.FolderSwitch
