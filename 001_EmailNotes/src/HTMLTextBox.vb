@@ -210,6 +210,11 @@ End Class
 Public Class clsNoteTextBox
     Inherits TextBox
 
+    Public Sub New()
+        ' Mono's TextBox has an edit menu of its own that would hide the note's menu (cmsNotes).
+        ContextMenu = Nothing
+    End Sub
+
     Public ReadOnly Property Document() As clsNoteTextBox
         Get
             Return Me

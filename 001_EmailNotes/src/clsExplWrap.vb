@@ -511,6 +511,8 @@ Class clsExplWrap
                 Else 'no enotes location set at all
                     objEmailNotes.Find(m_objMail, GetAutoLinkSetting, True, "")
                     If objEmailNotes.Found Then
+                        ' The pane was loaded before the link was made: it shows the linked note.
+                        If Not m_Control Is Nothing Then m_Control.Init(m_objMail, False)
                         If strDisplayButton.Equals("NOTESBUTTON") Or _
                         strDisplayButton.Equals("NOTESBUTTONOL2003") Then
                             If g_OutlookVersion < 14 Then

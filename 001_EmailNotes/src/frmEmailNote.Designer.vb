@@ -144,7 +144,6 @@ Partial Class frmEmailNote
         '
         Me.cmdCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmdCancel.BackColor = System.Drawing.SystemColors.Control
-        Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdCancel.Image = CType(resources.GetObject("cmdCancel.Image"), System.Drawing.Image)
         Me.cmdCancel.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.cmdCancel.Location = New System.Drawing.Point(444, 327)
@@ -254,6 +253,7 @@ Partial Class frmEmailNote
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.CancelButton = Me.cmdCancel
+        Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.None
         Me.ClientSize = New System.Drawing.Size(523, 369)
         Me.ControlBox = False
         Me.Controls.Add(Me.cmdNoteAddRemove)

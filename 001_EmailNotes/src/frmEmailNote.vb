@@ -594,8 +594,9 @@ Public Class frmEmailNote
     End Sub
 
     ''' <summary>
-    ''' cmdCancel is the form's CancelButton and carries DialogResult.Cancel, so Esc also runs this
-    ''' handler. Answering No resets DialogResult to None so the form stays open.
+    ''' cmdCancel is the form's CancelButton, so Esc also runs this handler. It carries no
+    ''' DialogResult (Mono closes a dialog as soon as such a button is clicked), so answering No
+    ''' leaves the form open.
     ''' </summary>
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 

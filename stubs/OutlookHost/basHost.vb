@@ -25,12 +25,73 @@ Public Module basHost
 
     Sub Main()
         Application.EnableVisualStyles()
+        Dim objFocus As New clsFocus
+        Application.AddMessageFilter(objFocus)
+        AddHandler Application.Idle, AddressOf objFocus.Application_Idle
         Try
             Application.Run(New frmExplorer(StartOutlook(If(File.Exists(MailboxFile()), MailboxFile(), SampleFile()))))
         Catch ex As Exception
             MsgBox("Error " & Err.Number & ": " & ex.Message, vbCritical, "Start - " & HOST_TITLE)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Stands in for the window manager that xvfb-run lacks (Mono activates no form without one),
+    ''' as Windows does for Outlook: a form shown or clicked is activated; while the add-in's forms
+    ''' (dialogs, windows) have the focus, the Outlook window they took it from is deactivated, and
+    ''' it is activated again when the last of them goes; a click in an Outlook window activates it.
+    ''' Mono leaves the windows disabled when a dialog ends by hiding itself: they are enabled again.
+    ''' </summary>
+    Private Class clsFocus
+        Implements IMessageFilter
+        ''' <summary>The add-in's forms that show, the active one last.</summary>
+        Private ReadOnly m_colShown As New List(Of Form)
+        Private m_objUnder As Object
+
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            Const WM_LBUTTONDOWN As Integer = &H201, WM_RBUTTONDOWN As Integer = &H204
+            Dim ctlClicked As Control = Control.FromHandle(m.HWnd)
+            If (m.Msg = WM_LBUTTONDOWN OrElse m.Msg = WM_RBUTTONDOWN) AndAlso ctlClicked IsNot Nothing AndAlso ctlClicked.FindForm() IsNot Nothing Then Activate(ctlClicked.FindForm())
+            Return False
+        End Function
+
+        Public Sub Application_Idle(ByVal sender As Object, ByVal e As EventArgs)
+            If Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Modal AndAlso f.Visible) Then
+                For Each frm As Form In m_colForms.Values
+                    frm.Enabled = True
+                Next
+            End If
+            If m_colShown.RemoveAll(Function(f) Not f.Visible) > 0 Then
+                If m_colShown.Count > 0 Then
+                    Activated(m_colShown.Last())
+                ElseIf m_objUnder IsNot Nothing AndAlso m_colForms.ContainsKey(m_objUnder) Then
+                    Activate(m_colForms(m_objUnder))
+                End If
+            End If
+            For Each frm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso Not m_colShown.Contains(f) AndAlso Not m_colForms.ContainsValue(f)).ToList()
+                Activate(frm)
+            Next
+        End Sub
+
+        Private Sub Activate(ByVal frm As Form)
+            Dim objWindow As Object = m_colForms.FirstOrDefault(Function(p) p.Value Is frm).Key
+            If TypeOf objWindow Is Outlook._Explorer Then CType(objWindow, Outlook._Explorer).Activate()
+            If TypeOf objWindow Is Outlook._Inspector Then CType(objWindow, Outlook._Inspector).Activate()
+            If objWindow IsNot Nothing Then
+                m_objUnder = Nothing
+            ElseIf m_colShown.LastOrDefault() IsNot frm Then
+                If m_objUnder Is Nothing Then m_objUnder = g_objApp.Session.Deactivate()
+                m_colShown.Remove(frm)
+                m_colShown.Add(frm)
+                Activated(frm)
+            End If
+        End Sub
+
+        ''' <summary>The form's Activated event, which only a window manager makes Mono raise.</summary>
+        Private Shared Sub Activated(ByVal frm As Form)
+            GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {EventArgs.Empty})
+        End Sub
+    End Class
 
     ''' <summary>The mailbox saved at the last close, in the user's profile.</summary>
     Public Function MailboxFile() As String
@@ -106,10 +167,12 @@ Public Module basHost
 
     ''' <summary>
     ''' Docks the pane's control (shown, as Office shows it) at the right of the form under the pane's
-    ''' title and a close button; the dock follows the pane's Visible and Width.
+    ''' title and a close button, with a splitter to resize it; the dock follows the pane's Visible and
+    ''' Width, and the pane's Width follows the splitter.
     ''' </summary>
     Private Sub DockPane(ByVal frm As Form, ByVal objPane As CustomTaskPane)
         Dim pnlPane As New Panel With {.Dock = DockStyle.Right, .Width = objPane.Width, .Visible = objPane.Visible}
+        Dim splPane As New Splitter With {.Dock = DockStyle.Right, .Visible = objPane.Visible}
         Dim lblTitle As New Label With {.Text = objPane.Title, .Dock = DockStyle.Top, .Height = 22, .TextAlign = ContentAlignment.MiddleLeft}
         Dim cmdClose As New Button With {.Text = "X", .Dock = DockStyle.Right, .Width = 22, .FlatStyle = FlatStyle.Flat}
         Dim ctlContent As Control = CType(objPane.ContentControl, Control)
@@ -117,13 +180,16 @@ Public Module basHost
         ctlContent.Visible = True
         lblTitle.Controls.Add(cmdClose)
         pnlPane.Controls.AddRange({ctlContent, lblTitle})
-        frm.Controls.Add(pnlPane)
+        frm.Controls.AddRange({pnlPane, splPane})
         ' Docking lays out the last control first: the ribbon spans the window, the list fills what is left.
         pnlPane.BringToFront()
+        splPane.BringToFront()
         frm.Controls.OfType(Of Control)().First(Function(c) c.Dock = DockStyle.Fill).BringToFront()
         AddHandler cmdClose.Click, Sub() objPane.Visible = False
+        AddHandler splPane.SplitterMoved, Sub() objPane.Width = pnlPane.Width
         AddHandler objPane.Changed, Sub()
                                         pnlPane.Visible = objPane.Visible
+                                        splPane.Visible = objPane.Visible
                                         pnlPane.Width = objPane.Width
                                     End Sub
     End Sub

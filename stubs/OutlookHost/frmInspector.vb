@@ -1,5 +1,5 @@
 ' Stand-in for Outlook's program (not Outlook): an inspector window of stubs/OutlookHost showing one
-' item (sender, recipients, subject, body) with the add-in's ribbon and task pane. A received or
+' item (sender, recipients, subject, attachments, body) with the add-in's ribbon and task pane. A received or
 ' sent mail offers Reply, Reply All and Forward; a new or response mail is edited here and sent with
 ' Send. Focus raises the inspector's Activate; closing the window closes the inspector.
 Imports Outlook = Microsoft.Office.Interop.Outlook
@@ -41,6 +41,7 @@ Public Class frmInspector
             AddField("Cc:", txtCc).Text = m_objItem.CC
         End If
         AddField("Subject:", txtSubject).Text = m_objItem.Subject
+        If m_objItem.Attachments.Count > 0 Then AddField("Attached:", New TextBox).Text = Join(CType(m_objItem.Attachments, IEnumerable).Cast(Of Object)().Select(Function(a) CStr(a.FileName)).ToArray(), "; ")
         txtBody.Text = Replace(Replace(m_objItem.Body & "", vbCrLf, vbLf), vbLf, vbCrLf)
         Controls.AddRange({txtBody, tlpHeader, tsRibbon})
         m_Ribbon = New clsRibbon(tsRibbon, "Microsoft.Outlook." & If(blnMail, "Mail", "Post") & If(blnCompose, ".Compose", ".Read"), objInsp)

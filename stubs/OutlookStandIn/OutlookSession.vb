@@ -18,6 +18,7 @@
 '              SelectionChange); setting CurrentFolder raises FolderSwitch and SelectionChange
 '   Inspectors.Add(item) or item.Display     a new inspector window (raises NewInspector)
 '   _Inspector: Activate, Close(OlInspectorClose)
+'   NameSpace.Deactivate                     no window active any more (a dialog has the focus)
 '   Application.RaiseItemContextMenuDisplay(commandBar, selection)
 '   _MailItem.Send, Copy; Office: CommandBarControl.Execute (a click), CTPFactory.PaneCreated,
 '   CustomTaskPane.Changed, RibbonUI.Invalidated, RibbonControl and COMAddIn constructors (Office.vb)
@@ -278,6 +279,14 @@ Namespace Microsoft.Office.Interop.Outlook
             If objOld IsNot Nothing Then Fire(objOld, WindowEvent.Deactivate)
             Fire(objWindow, WindowEvent.Activate)
         End Sub
+
+        ''' <summary>Host-facing: the focus leaves Outlook's windows (e.g. for a dialog); returns the window that had it, which raises Deactivate.</summary>
+        Public Function Deactivate() As Object
+            Dim objOld As Object = m_Active
+            m_Active = Nothing
+            If objOld IsNot Nothing Then Fire(objOld, WindowEvent.Deactivate)
+            Return objOld
+        End Function
 
         Friend Sub CloseWindow(ByVal objWindow As Object)
             If Not (ExplorerList.Remove(TryCast(objWindow, _Explorer)) Or InspectorList.Remove(TryCast(objWindow, _Inspector))) Then Exit Sub
