@@ -53,6 +53,8 @@ Public Class HTMLTextBox
             SetFontValues(wbHTMLTextBox)
             m_strText = HTMLToText(m_strHTML)
             wbHTMLTextBox.Text = m_strText
+            ' A new note starts a new undo history, as on Windows (Mono's TextBox keeps the old one).
+            wbHTMLTextBox.ClearUndo()
             m_strLastText = m_strText
         End Set
     End Property

@@ -742,12 +742,20 @@ Namespace Microsoft.Office.Interop.Outlook
             End Set
         End Property
 
+        ''' <summary>Outlook reads the view, then gives its XML back in its own layout: one element a
+        ''' line, indented by tabs.</summary>
         Public Sub Apply()
+            Dim xView As XElement
+            Dim sbXml As New Text.StringBuilder("<?xml version=""1.0""?>" & vbCrLf)
             Try
-                XDocument.Parse(m_Folder.ViewXML)
+                xView = XElement.Parse(m_Folder.ViewXML)
             Catch ex As Exception
                 Throw New COMException("The operation failed.")
             End Try
+            Using xwView As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(sbXml, New System.Xml.XmlWriterSettings With {.Indent = True, .IndentChars = vbTab, .NewLineChars = vbCrLf, .OmitXmlDeclaration = True})
+                xView.Save(xwView)
+            End Using
+            m_Folder.ViewXML = sbXml.ToString()
         End Sub
     End Class
 
