@@ -96,8 +96,9 @@ Public Class frmConfirmAutoAddPrompt
             e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
 
-            ' Drop the Outlook object references when the form closes. Hide does not raise
-            ' FormClosing, so the caller can still read the results after Hide.
+            ' Drop the Outlook object references when the form closes. The results stay for the
+            ' caller: closing a dialog keeps the form (Mono leaves the windows under a hidden
+            ' dialog disabled).
             m_objMailItem = Nothing
             m_oENFld = Nothing
 
@@ -237,7 +238,7 @@ Public Class frmConfirmAutoAddPrompt
         End Try
         ' This is set outside the Try, so it happens even when reading the choice fails.
         m_blnConfirmAutoAddPromptFormHidden = True
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnNo_Click(sender As System.Object, _
@@ -266,7 +267,7 @@ Public Class frmConfirmAutoAddPrompt
             Err.Clear()
         End Try
         m_blnConfirmAutoAddPromptFormHidden = True
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub optLinkYes_CheckedChanged(sender As System.Object, _

@@ -3,22 +3,23 @@ Option Compare Text
 Public Class frmDeleteDetach
 
     ''' <summary>
-    ''' 1 after OK, 0 after Cancel or Escape; Hide keeps the form so callers can also read the
-    ''' option buttons.
+    ''' 1 after OK, 0 after Cancel or Escape; closing a dialog keeps the form so callers can also
+    ''' read the option buttons (Mono, unlike Windows, leaves the windows under a hidden dialog
+    ''' disabled).
     ''' </summary>
     Public intOKClicked As Integer
 
     Private Sub blnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles blnOK.Click
 
         intOKClicked = 1
-        Me.Hide()
+        Me.Close()
 
     End Sub
 
     Private Sub blnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles blnCancel.Click
 
         intOKClicked = 0
-        Me.Hide()
+        Me.Close()
 
     End Sub
 

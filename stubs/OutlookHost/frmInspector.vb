@@ -41,7 +41,7 @@ Public Class frmInspector
             AddField("Cc:", txtCc).Text = m_objItem.CC
         End If
         AddField("Subject:", txtSubject).Text = m_objItem.Subject
-        If m_objItem.Attachments.Count > 0 Then AddField("Attached:", New TextBox).Text = Join(CType(m_objItem.Attachments, IEnumerable).Cast(Of Object)().Select(Function(a) CStr(a.FileName)).ToArray(), "; ")
+        If m_objItem.Attachments.Count > 0 Then AddField("Attached:", New TextBox With {.Text = Join(CType(m_objItem.Attachments, IEnumerable).Cast(Of Object)().Select(Function(a) CStr(a.FileName)).ToArray(), "; ")}).ReadOnly = True
         txtBody.Text = Replace(Replace(m_objItem.Body & "", vbCrLf, vbLf), vbLf, vbCrLf)
         Controls.AddRange({txtBody, tlpHeader, tsRibbon})
         m_Ribbon = New clsRibbon(tsRibbon, "Microsoft.Outlook." & If(blnMail, "Mail", "Post") & If(blnCompose, ".Compose", ".Read"), objInsp)
