@@ -209,10 +209,10 @@ Namespace Microsoft.Office.Interop.Outlook
         Friend Function Relocate(ByVal objDest As MAPIFolder) As Boolean
             Dim objSource As MAPIFolder = m_Folder
             If DirectCast(objSource, Folder).OnBeforeItemMove(Me, objDest) Then Return False
-            objSource.ItemList.Remove(Me)
             If objDest Is Nothing Then
-                objSource.TheStore.Rdo.OnDeleted(m_EntryID, objSource.EntryID)
+                DeleteForGood()
             Else
+                objSource.ItemList.Remove(Me)
                 m_Folder = objDest
                 objDest.ItemList.Add(Me)
                 objDest.TheStore.Rdo.OnMoved(m_EntryID, objSource.EntryID, objDest.EntryID)
@@ -220,10 +220,11 @@ Namespace Microsoft.Office.Interop.Outlook
             Return True
         End Function
 
-        ''' <summary>Deletes without Outlook's BeforeItemMove, as MAPI does (Redemption's Delete).</summary>
+        ''' <summary>Deletes without Outlook's BeforeItemMove, as MAPI does (Redemption's Delete). The
+        ''' store event comes while the item still opens by its EntryID, as the add-in's handler needs.</summary>
         Friend Sub DeleteForGood()
-            m_Folder.ItemList.Remove(Me)
             m_Folder.TheStore.Rdo.OnDeleted(m_EntryID, m_Folder.EntryID)
+            m_Folder.ItemList.Remove(Me)
         End Sub
 
         Friend Function FindProp(ByVal strName As String) As UserProperty

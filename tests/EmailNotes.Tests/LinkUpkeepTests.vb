@@ -53,10 +53,32 @@ Public Class LinkUpkeepTests
 
     ''' <summary>
     ''' Deleting for good in the folder the explorer shows (Folder.BeforeItemMove with no target): a
-    ''' note on that mail alone goes, a note on several mails is detached from it.
+    ''' note on that mail alone goes, a note on several mails is detached from it. The store
+    ''' watcher is told to let these deletes pass, so only the explorer's handler acts.
     ''' </summary>
     <Fact>
     Public Sub PermanentDeleteInTheExplorersFolderDeletesOrDetachesTheNote()
+        AssertDeletedForGoodDeletesOrDetaches(
+            Sub(objMail)
+                objMail.Delete()
+                m_Setup.Explorer.CurrentFolder = Folder(Outlook.OlDefaultFolders.olFolderDeletedItems)
+                Try
+                    blnDeleteFire = False
+                    objMail.Delete()
+                Finally
+                    m_Setup.Explorer.CurrentFolder = Folder(Outlook.OlDefaultFolders.olFolderInbox)
+                End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>The same rule through the store watcher (OnMessageDeletedEx), for a mail deleted for
+    ''' good through Redemption, which raises no Outlook event.</summary>
+    <Fact>
+    Public Sub MailDeletedForGoodThroughTheStoreDeletesOrDetachesTheNote()
+        AssertDeletedForGoodDeletesOrDetaches(Sub(objMail) PermanentDeleteEmail(objMail.EntryID))
+    End Sub
+
+    Private Sub AssertDeletedForGoodDeletesOrDetaches(ByVal actDelete As Action(Of Outlook.MailItem))
         Dim objOnly As Outlook.MailItem = HTMLTextBoxTests.MailWithNote(m_Setup.OutlookApp, "note on one mail")
         Dim objShared As Outlook.MailItem = HTMLTextBoxTests.MailWithNote(m_Setup.OutlookApp, "note on two mails")
         Dim objOther As Outlook.MailItem = m_Setup.OutlookApp.CreateItem(Outlook.OlItemType.olMailItem)
@@ -66,15 +88,8 @@ Public Class LinkUpkeepTests
 
         objOther.Save()
         Call New clsEmailNotes().AddLinkToNote(objSharedNote.EntryID, objOther)
-        objOnly.Delete()
-        objShared.Delete()
-        m_Setup.Explorer.CurrentFolder = Folder(Outlook.OlDefaultFolders.olFolderDeletedItems)
-        Try
-            objOnly.Delete()
-            objShared.Delete()
-        Finally
-            m_Setup.Explorer.CurrentFolder = Folder(Outlook.OlDefaultFolders.olFolderInbox)
-        End Try
+        actDelete(objOnly)
+        actDelete(objShared)
 
         Assert.NotSame(objNotesFolder, objOnlyNote.Parent)
         Assert.Same(objNotesFolder, objSharedNote.Parent)
