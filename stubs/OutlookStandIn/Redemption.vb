@@ -105,19 +105,27 @@ Namespace Redemption
         End Property
 
         Friend Sub OnCreated(ByVal strEntryID As String, ByVal strParentID As String)
-            RaiseEvent OnMessageCreatedEx(strEntryID, strParentID)
+            Notify(Sub() RaiseEvent OnMessageCreatedEx(strEntryID, strParentID))
         End Sub
 
         Friend Sub OnMoved(ByVal strEntryID As String, ByVal strOldParentID As String, ByVal strNewParentID As String)
-            RaiseEvent OnMessageMovedEx(strEntryID, strOldParentID, strNewParentID)
+            Notify(Sub() RaiseEvent OnMessageMovedEx(strEntryID, strOldParentID, strNewParentID))
         End Sub
 
         Friend Sub OnCopied(ByVal strEntryID As String)
-            RaiseEvent OnMessageCopied(strEntryID)
+            Notify(Sub() RaiseEvent OnMessageCopied(strEntryID))
         End Sub
 
         Friend Sub OnDeleted(ByVal strEntryID As String, ByVal strParentID As String)
-            RaiseEvent OnMessageDeletedEx(strEntryID, strParentID)
+            Notify(Sub() RaiseEvent OnMessageDeletedEx(strEntryID, strParentID))
+        End Sub
+
+        ''' <summary>Store events are MAPI notifications, apart from the call that changed the store: the
+        ''' Err a handler leaves set does not come back to that call.</summary>
+        Private Shared Sub Notify(ByVal actRaise As Action)
+            Dim blnCallerErr As Boolean = Err.Number <> 0
+            actRaise()
+            If Not blnCallerErr Then Err.Clear()
         End Sub
     End Class
 

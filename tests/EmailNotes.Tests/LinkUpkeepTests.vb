@@ -78,6 +78,20 @@ Public Class LinkUpkeepTests
         AssertDeletedForGoodDeletesOrDetaches(Sub(objMail) PermanentDeleteEmail(objMail.EntryID))
     End Sub
 
+    ''' <summary>A mail folder gets a user property through a post item that is then deleted for good:
+    ''' the store watcher sees a deleted item that is no mail, and nothing is left behind.</summary>
+    <Fact>
+    Public Sub FolderUserPropertyLeavesNoItemBehind()
+        Dim objInbox As Outlook.MAPIFolder = Folder(Outlook.OlDefaultFolders.olFolderInbox)
+        Dim objBin As Outlook.MAPIFolder = Folder(Outlook.OlDefaultFolders.olFolderDeletedItems)
+        Dim intCounts As Integer() = {objInbox.Items.Count, objBin.Items.Count}
+
+        AddUserPropertyToFolder("LinkUpkeepTest", objInbox.EntryID)
+
+        Assert.True(CheckIfFolderHasUserProperty(objInbox.EntryID, "LinkUpkeepTest"))
+        Assert.Equal(intCounts, {objInbox.Items.Count, objBin.Items.Count})
+    End Sub
+
     Private Sub AssertDeletedForGoodDeletesOrDetaches(ByVal actDelete As Action(Of Outlook.MailItem))
         Dim objOnly As Outlook.MailItem = HTMLTextBoxTests.MailWithNote(m_Setup.OutlookApp, "note on one mail")
         Dim objShared As Outlook.MailItem = HTMLTextBoxTests.MailWithNote(m_Setup.OutlookApp, "note on two mails")
