@@ -642,7 +642,7 @@ Partial Public Class TaskPane
             Else
                 msgAns = MsgBox("Your Email Notes for Outlook Trial has Expired!" & vbCrLf & vbCrLf & "Would you like to go to our Website to register now?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Trial Expired - " & g_AppTitle)
                 If (msgAns = MsgBoxResult.Yes) Then
-                    Process.Start("http://www.notes-vendor.example/sr/en2/order.asp")
+                    OpenURL("http://www.notes-vendor.example/sr/en2/order.asp")
                 End If
             End If
 

@@ -108,7 +108,7 @@ Public Class frmAbout
   End Sub
 
   Private Sub lblHomePage_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblHomePage.LinkClicked
-    Call System.Diagnostics.Process.Start("http://www.veldebex.com/sr/en2/home.asp")
+    Call OpenURL("http://www.veldebex.com/sr/en2/home.asp")
 
   End Sub
 

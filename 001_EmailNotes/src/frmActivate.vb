@@ -187,7 +187,7 @@ Public Class frmActivate
     End Sub
 
     Private Sub lblPurchaseNew_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblPurchaseNew.LinkClicked
-        System.Diagnostics.Process.Start("http://www.orders.example/sr/en2/order.asp")
+        OpenURL("http://www.orders.example/sr/en2/order.asp")
     End Sub
 
     Private Sub lblRegisterWithDiffCode_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblRegisterWithDiffCode.LinkClicked
@@ -197,7 +197,7 @@ Public Class frmActivate
     End Sub
 
     Private Sub lblRetrieveCode_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblRetrieveCode.LinkClicked
-        System.Diagnostics.Process.Start("http://www.codes.example/getcodes.asp")
+        OpenURL("http://www.codes.example/getcodes.asp")
     End Sub
 
     ''' <summary>

@@ -314,7 +314,7 @@ Public Class frmEmailNote
                 If msgRet = MsgBoxResult.Yes Then
 
                     'Open the page for buying the status
-                    System.Diagnostics.Process.Start("http://www.vendor.example/order.asp")
+                    OpenURL("http://www.vendor.example/order.asp")
 
                 End If
 

@@ -10,7 +10,7 @@ Public Class frmEvalVersion
     End Sub
 
     Private Sub cmdOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOrder.Click
-        System.Diagnostics.Process.Start("http://www.veldebex.com/sr/en2/order.asp")
+        OpenURL("http://www.veldebex.com/sr/en2/order.asp")
     End Sub
 
     Private Sub cmdRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRegister.Click

@@ -50,7 +50,7 @@ Public Class frmManualActivate
     End Sub
 
     Private Sub lblActivateUrl_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblActivateUrl.LinkClicked
-            Process.Start(strActivateURL)
+            OpenURL(strActivateURL)
 
     End Sub
 

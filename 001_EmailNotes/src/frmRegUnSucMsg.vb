@@ -18,7 +18,7 @@ Public Class frmRegUnSucMsg
     End Sub
 
     Private Sub lblDownload_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblDownload.LinkClicked
-        System.Diagnostics.Process.Start("http://www.vendor.example/sr/en2/download_process.asp")
+        OpenURL("http://www.vendor.example/sr/en2/download_process.asp")
     End Sub
     Private Sub lblDownload_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblDownload.MouseHover
         Call Hyperlink_MouseOver(lblDownload)

@@ -25,6 +25,8 @@ Public Module basHost
 
     Sub Main()
         Application.EnableVisualStyles()
+        ' As Outlook does, a fault an add-in's handler leaves unhandled is shown, and the windows stay.
+        AddHandler Application.ThreadException, Sub(sender, e) MsgBox(e.Exception.Message, vbCritical, HOST_TITLE)
         Dim objFocus As New clsFocus
         Application.AddMessageFilter(objFocus)
         AddHandler Application.Idle, AddressOf objFocus.Application_Idle
