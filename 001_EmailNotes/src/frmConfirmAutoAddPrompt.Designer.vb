@@ -172,7 +172,7 @@ Partial Class frmConfirmAutoAddPrompt
         '
         Me.btnYes.Location = New System.Drawing.Point(370, 262)
         Me.btnYes.Name = "btnYes"
-        Me.btnYes.Size = New System.Drawing.Size(80, 22)
+        Me.btnYes.Size = New System.Drawing.Size(80, 23)
         Me.btnYes.TabIndex = 1
         Me.btnYes.Text = "&Yes"
         Me.btnYes.UseVisualStyleBackColor = True
@@ -182,7 +182,7 @@ Partial Class frmConfirmAutoAddPrompt
         Me.btnNo.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnNo.Location = New System.Drawing.Point(460, 262)
         Me.btnNo.Name = "btnNo"
-        Me.btnNo.Size = New System.Drawing.Size(80, 22)
+        Me.btnNo.Size = New System.Drawing.Size(80, 23)
         Me.btnNo.TabIndex = 2
         Me.btnNo.Text = "&No"
         Me.btnNo.UseVisualStyleBackColor = True
