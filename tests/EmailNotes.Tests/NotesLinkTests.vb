@@ -39,7 +39,7 @@ Public Class NotesLinkTests
         Return GetENProcessedItemProperty(objItem, strName)
     End Function
 
-    Private Shared Sub Raise(ByVal ctl As Control, ByVal strOn As String)
+    Friend Shared Sub Raise(ByVal ctl As Control, ByVal strOn As String)
         Dim objArgs As EventArgs = If(strOn = "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0), EventArgs.Empty)
         GetType(Control).GetMethod(strOn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {objArgs})
     End Sub

@@ -156,24 +156,34 @@ Public Class SettingsLicenceTests
     End Sub
 
     ''' <summary>
-    ''' The Win32 stand-in hands the address to xdg-open; an xdg-open of the test's own, first on
-    ''' the PATH, writes down what it was given.
+    ''' Buy, the trial screen's Order Online, the Register screen's link and About's home page open
+    ''' their address through the add-in's OpenURL: the Win32 stand-in hands it to xdg-open; an
+    ''' xdg-open of the test's own, first on the PATH, writes down what it was given.
     ''' </summary>
     <Fact>
-    Public Sub BuyHandsTheOrderAddressToTheDesktopOpener()
+    Public Sub LinksHandTheirAddressToTheDesktopOpener()
         Dim strBin As String = IO.Path.Combine(IO.Path.GetTempPath(), "SettingsLicenceTests-bin")
         Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
         IO.Directory.CreateDirectory(strBin)
         IO.File.WriteAllText(strBin & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" > """ & strBin & "/opened.tmp""; mv """ & strBin & "/opened.tmp"" """ & strBin & "/opened.txt""" & vbLf)
         Process.Start("chmod", "+x """ & strBin & "/xdg-open""").WaitForExit()
+        Dim Opened = Function(click As Action) As String
+                         IO.File.Delete(strBin & "/opened.txt")
+                         click()
+                         For intWait As Integer = 1 To 50
+                             If IO.File.Exists(strBin & "/opened.txt") Then Exit For
+                             Threading.Thread.Sleep(100)
+                         Next
+                         Return IO.File.ReadAllText(strBin & "/opened.txt").Trim()
+                     End Function
         Try
             Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
-            m_Setup.Connect.cmdENBuyEmailNotesRibbon_Click(Nothing)
-            For intWait As Integer = 1 To 50
-                If IO.File.Exists(strBin & "/opened.txt") Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Equal("http://www.vendor.example/sr/en2/order.asp", IO.File.ReadAllText(strBin & "/opened.txt").Trim())
+            Assert.Equal("http://www.vendor.example/sr/en2/order.asp", Opened(Sub() m_Setup.Connect.cmdENBuyEmailNotesRibbon_Click(Nothing)))
+            Using frmTrial As New frmEvalVersion, frmRegister As New frmActivate, frmAboutBox As New frmAbout
+                Assert.Equal("http://www.veldebex.com/sr/en2/order.asp", Opened(Sub() NotesLinkTests.Raise(frmTrial.cmdOrder, "OnClick")))
+                Assert.Equal("http://www.orders.example/sr/en2/order.asp", Opened(Sub() ClickLink(frmRegister.lblPurchaseNew)))
+                Assert.Equal("http://www.veldebex.com/sr/en2/home.asp", Opened(Sub() ClickLink(frmAboutBox.lblHomePage)))
+            End Using
         Finally
             Environment.SetEnvironmentVariable("PATH", strPath)
             IO.Directory.Delete(strBin, True)
