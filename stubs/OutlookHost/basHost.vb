@@ -22,9 +22,15 @@ Public Module basHost
     ''' <summary>The form that shows each Outlook window (explorer or inspector).</summary>
     Private ReadOnly m_colForms As New Dictionary(Of Object, Form)
     Private m_arrCustom As Array
+    ''' <summary>Shows the add-in's MessageBoxA boxes (stubs/win32); kept here so the callback lives.</summary>
+    Private ReadOnly m_fnMessageBox As MessageBoxHandler = AddressOf ShowMessageBox
+
+    Private Delegate Function MessageBoxHandler(ByVal lpText As String, ByVal lpCaption As String, ByVal wType As Integer) As Integer
+    Private Declare Sub SetMessageBoxHandler Lib "libwin32.so" (ByVal fnHandler As MessageBoxHandler)
 
     Sub Main()
         Application.EnableVisualStyles()
+        SetMessageBoxHandler(m_fnMessageBox)
         ' As Outlook does, a fault an add-in's handler leaves unhandled is shown, and the windows stay.
         AddHandler Application.ThreadException, Sub(sender, e) MsgBox(e.Exception.Message, vbCritical, HOST_TITLE)
         Dim objFocus As New clsFocus
@@ -94,6 +100,11 @@ Public Module basHost
             GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {EventArgs.Empty})
         End Sub
     End Class
+
+    ''' <summary>MessageBoxA's box: the buttons of the type's low 4 bits, its icon (16, 32, 48, 64); the button pressed (IDOK 1 .. IDNO 7).</summary>
+    Private Function ShowMessageBox(ByVal lpText As String, ByVal lpCaption As String, ByVal wType As Integer) As Integer
+        Return MsgBox(lpText, CType(wType And &H7F, MsgBoxStyle), lpCaption)
+    End Function
 
     ''' <summary>The mailbox saved at the last close, in the user's profile.</summary>
     Public Function MailboxFile() As String
@@ -173,7 +184,9 @@ Public Module basHost
     ''' Width, and the pane's Width follows the splitter.
     ''' </summary>
     Private Sub DockPane(ByVal frm As Form, ByVal objPane As CustomTaskPane)
-        Dim pnlPane As New Panel With {.Dock = DockStyle.Right, .Width = objPane.Width, .Visible = objPane.Visible}
+        ' As tall as the window from the start (hidden, it is not laid out): the control docked in it
+        ' never shrinks below its anchored parts, which would leave them out of place.
+        Dim pnlPane As New Panel With {.Dock = DockStyle.Right, .Width = objPane.Width, .Height = frm.ClientSize.Height, .Visible = objPane.Visible}
         Dim splPane As New Splitter With {.Dock = DockStyle.Right, .Visible = objPane.Visible}
         Dim lblTitle As New Label With {.Text = objPane.Title, .Dock = DockStyle.Top, .Height = 22, .TextAlign = ContentAlignment.MiddleLeft}
         Dim cmdClose As New Button With {.Text = "X", .Dock = DockStyle.Right, .Width = 22, .FlatStyle = FlatStyle.Flat}

@@ -44,6 +44,11 @@ Public Class frmInspector
         If m_objItem.Attachments.Count > 0 Then AddField("Attached:", New TextBox With {.Text = Join(CType(m_objItem.Attachments, IEnumerable).Cast(Of Object)().Select(Function(a) CStr(a.FileName)).ToArray(), "; ")}).ReadOnly = True
         txtBody.Text = Replace(Replace(m_objItem.Body & "", vbCrLf, vbLf), vbLf, vbCrLf)
         Controls.AddRange({txtBody, tlpHeader, tsRibbon})
+        ' As in Outlook, the item holds what the window shows as it is typed.
+        AddHandler txtTo.TextChanged, Sub() m_objItem.To = txtTo.Text
+        AddHandler txtCc.TextChanged, Sub() m_objItem.CC = txtCc.Text
+        AddHandler txtSubject.TextChanged, Sub() m_objItem.Subject = txtSubject.Text
+        AddHandler txtBody.TextChanged, Sub() m_objItem.Body = txtBody.Text
         m_Ribbon = New clsRibbon(tsRibbon, "Microsoft.Outlook." & If(blnMail, "Mail", "Post") & If(blnCompose, ".Compose", ".Read"), objInsp)
         HostWindow(Me, objInsp)
     End Sub
@@ -62,14 +67,9 @@ Public Class frmInspector
         If objResponse IsNot Nothing Then objResponse.Display()
     End Sub
 
-    ''' <summary>The edits go into the mail, then the mail's Send: its Send and ItemSend events, then Sent Items.</summary>
+    ''' <summary>The mail's Send: its Send and ItemSend events, then Sent Items.</summary>
     Private Sub Send_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Dim objMail As Outlook._MailItem = CType(m_objItem, Outlook._MailItem)
-        If txtTo.Modified Then objMail.To = txtTo.Text
-        If txtCc.Modified Then objMail.CC = txtCc.Text
-        If txtSubject.Modified Then objMail.Subject = txtSubject.Text
-        If txtBody.Modified Then objMail.Body = txtBody.Text
-        objMail.Send()
+        CType(m_objItem, Outlook._MailItem).Send()
     End Sub
 
     Private Sub frmInspector_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown

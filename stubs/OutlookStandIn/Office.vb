@@ -398,7 +398,7 @@ Namespace Microsoft.Office.Core
             m_Window = objWindow
             Dim objForm As Windows.Forms.Control = TryCast(objControl, Windows.Forms.Control)
             If objForm IsNot Nothing Then
-                m_Width = objForm.Width
+                m_Width = 300 ' a new pane opens at a width that shows its controls, not at the control's designed width
                 m_Height = objForm.Height
             End If
         End Sub

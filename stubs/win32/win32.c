@@ -3,7 +3,8 @@
  * (user32: MessageBoxA, GetForegroundWindow, SetForegroundWindow, FindWindowA, SetWindowPos;
  * kernel32: GetTempPathA, GetVolumeInformationA; shell32: ShellExecuteA, SHGetFolderPath).
  * Built into libwin32.so; the <dllmap> entries of EmailNotes.dll.config and CyteLor.dll.config
- * send those DLL names here under Mono. No windows of Windows exist here.
+ * send those DLL names here under Mono. No windows of Windows exist here: MessageBoxA shows its box
+ * through the handler the Outlook stand-in program sets (SetMessageBoxHandler).
  */
 #include <pthread.h>
 #include <spawn.h>
@@ -21,8 +22,15 @@ extern char **environ;
 #define CSIDL_WINDOWS 0x24
 #define E_INVALIDARG 0x80070057
 
+/* Shows the box and answers the button pressed (IDOK 1 .. IDNO 7); the Outlook stand-in program sets it. */
+static int (*messageBoxHandler)(const char *text, const char *caption, unsigned type);
+
+void SetMessageBoxHandler(int (*handler)(const char *, const char *, unsigned)) { messageBoxHandler = handler; }
+
+/* Without a handler (no window program, e.g. the tests) the box goes to standard error, answered IDOK. */
 long MessageBoxA(void *hwnd, const char *text, const char *caption, unsigned type)
 {
+    if (messageBoxHandler) return messageBoxHandler(text, caption, type);
     fprintf(stderr, "MessageBoxA: %s: %s\n", caption ? caption : "", text ? text : "");
     return IDOK;
 }

@@ -34,4 +34,44 @@ Public Class HostTests
         IO.File.Delete(strSaved)
     End Sub
 
+    ''' <summary>
+    ''' Issue 18: in a new mail's window the user types To and Subject, then a note in the window's
+    ''' pane, goes back to the mail's text and sends: the note carries the subject the window showed.
+    ''' </summary>
+    <Fact>
+    Public Sub NoteTypedInANewMailsPaneCarriesTheTypedSubject()
+        Dim objMail As Outlook.MailItem
+        Dim objInsp As Outlook.Inspector
+        Dim frmInsp As frmInspector
+        Dim colFields As List(Of Control)
+        Dim txtNote As clsNoteTextBox
+        Dim strSaved As String = IO.Path.GetTempFileName()
+        AddinSetup.ClearProfile()
+        Using tmrTry As Timer = AddinSetup.AnswerDialog(Of frmEvalVersion)(Sub(frm) frm.cmdTry.PerformClick())
+            StartOutlook(SampleFile())
+        End Using
+        Try
+            objMail = g_objApp.CreateItem(Outlook.OlItemType.olMailItem)
+            objMail.Display()
+            objInsp = g_objApp.ActiveInspector()
+            frmInsp = New frmInspector(objInsp)
+            frmInsp.Show()
+            colFields = frmInsp.Controls.OfType(Of TableLayoutPanel)().Single().Controls.Cast(Of Control)().ToList()
+            colFields(colFields.FindIndex(Function(c) c.Text = "To:") + 1).Text = "dana.evans@northwind.example"
+            colFields(colFields.FindIndex(Function(c) c.Text = "Subject:") + 1).Text = "Room booking"
+            txtNote = CType(g_colInspWrap.Cast(Of clsInspWrap)().Single(Function(w) w.Inspector Is objInsp).TaskPane.ContentControl, TaskPane).htmlEmailNotes.wbHTMLTextBox
+            txtNote.Focus()
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtNote, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            txtNote.AppendText("Ask about the projector")
+            ' Back into the mail's text: the pane saves the note as it loses the focus.
+            frmInsp.Controls.OfType(Of TextBox)().Single().Focus()
+            Application.DoEvents()
+            frmInsp.Controls.OfType(Of ToolStrip)().Single().Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Send").PerformClick()
+            Assert.Equal("Room booking", NotesPaneTests.NoteOf(objMail).Subject)
+        Finally
+            StopOutlook(strSaved)
+            IO.File.Delete(strSaved)
+        End Try
+    End Sub
+
 End Class
