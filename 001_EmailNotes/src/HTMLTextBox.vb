@@ -41,12 +41,14 @@ Public Class HTMLTextBox
 
     ''' <summary>
     ''' Get returns the note as it was set while it is unedited, otherwise the edited text as a note
-    ''' page (markup escaped, line breaks as &lt;br/&gt;).
+    ''' page (markup escaped, line breaks as &lt;br/&gt;); either page's bgcolor is the editor's
+    ''' colour (BG_Color), so a colour change alone changes the page.
     ''' </summary>
     Public Property HTMLBody() As String
         Get
-            If wbHTMLTextBox.Text.Equals(m_strText) Then Return m_strHTML
-            Return New clsEmailNotes().ConvertToHTML(Regex.Replace(wbHTMLTextBox.Text, "\r\n|\r|\n", vbCrLf))
+            Dim strHTML As String = m_strHTML
+            If Not wbHTMLTextBox.Text.Equals(m_strText) Then strHTML = New clsEmailNotes().ConvertToHTML(Regex.Replace(wbHTMLTextBox.Text, "\r\n|\r|\n", vbCrLf))
+            Return Regex.Replace(strHTML, "(<body bgcolor=')[^']*", "${1}" & GetHexColor(BG_Color), RegexOptions.IgnoreCase)
         End Get
         Set(ByVal value As String)
             m_strHTML = value & ""

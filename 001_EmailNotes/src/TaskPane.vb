@@ -969,10 +969,16 @@ Partial Public Class TaskPane
 
                 ' After the first save of a new note in an inspector, the pane is re-initialised
                 ' so it shows the note as found. This is skipped while the mail is being sent.
+                ' In the explorer the note is found again without reloading the editor, so the
+                ' next save updates it too.
                 If objNote.Found.Equals(False) AndAlso blnInspectorWindow AndAlso Not m_blnSendingMode Then
 
                     Init(m_oMail, blnInspectorWindow)
                     htmlEmailNotes.SetFocusOnNotes(False)
+
+                ElseIf objNote.Found.Equals(False) AndAlso Not blnInspectorWindow Then
+                    objNote = New clsEmailNotes
+                    objNote.Find(m_oMail, False, False, "")
 
                 ElseIf g_OutlookVersion.Equals(14) Then
 
@@ -999,7 +1005,7 @@ Partial Public Class TaskPane
 
             notetext = htmlEmailNotes.HTMLBody
             ' A colour change is saved through the lost-focus path, but only when the note is
-            ' non-blank and differs from the stored text.
+            ' non-blank and differs from the stored page, whose bgcolor is the note's colour.
             If Not htmlEmailNotes.IsBlankNote AndAlso Not notetext.Equals(objNote.Notes) Then
                 NotesPaneLostFocus(notetext)
             End If

@@ -1587,6 +1587,7 @@ L3:
 
         'need to release control from being bound to the e-mail
         'before move otherwise we get a store locking error.
+        If Not Item Is m_objMail Then Exit Sub
         If Not m_Pane Is Nothing Then
             If Not m_Control Is Nothing Then
                 m_Control.ReleaseMail()

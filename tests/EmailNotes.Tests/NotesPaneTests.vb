@@ -232,6 +232,93 @@ Public Class NotesPaneTests
         frmExpl.Hide()
     End Sub
 
+    ''' <summary>The explorer's window gets the focus (at its start, or back from a dialog), as the host tells Outlook.</summary>
+    Private Shared Sub ActivateExplorer()
+        g_objApp.Session.Deactivate()
+        CType(g_objApp.ActiveExplorer(), Outlook._Explorer).Activate()
+    End Sub
+
+    ''' <summary>The explorer's window as the host shows it, the pane docked, with a list to click.</summary>
+    Private Shared Function ShowExplorer() As Form
+        Dim frmExpl As New Form
+        frmExpl.Controls.Add(New ListView With {.Dock = DockStyle.Fill})
+        HostWindow(frmExpl, g_objApp.ActiveExplorer())
+        frmExpl.Show()
+        ActivateExplorer()
+        Return frmExpl
+    End Function
+
+    ''' <summary>
+    ''' Issue 17, 1 and 2: a note typed in the pane, saved when the list is clicked, then added to
+    ''' and saved the same way: the one note holds both (saving the new note moves it out of the
+    ''' Inbox the explorer shows, which must not release the selected mail).
+    ''' </summary>
+    <Fact>
+    Public Sub SecondEditInThePaneIsSavedIntoTheSameNote()
+        Dim objMail As Outlook.MailItem = NewMail()
+        Dim objNotes As Object = g_objApp.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox).Parent.Folders("Veldebex Settings").Folders("EmailNote")
+        Dim intNotes As Integer = objNotes.Items.Count
+        Dim frmExpl As Form = ShowExplorer()
+        Dim objEditor As clsNoteTextBox
+
+        SelectMail(objMail)
+        objEditor = Pane().htmlEmailNotes.wbHTMLTextBox
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objEditor, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        Application.DoEvents()
+        objEditor.SelectedText = "Pack desk"
+        frmExpl.Controls(0).Focus()
+        Application.DoEvents()
+        objEditor.Focus()
+        Application.DoEvents()
+        objEditor.SelectionStart = objEditor.TextLength
+        objEditor.SelectedText = " and label boxes"
+        frmExpl.Controls(0).Focus()
+        Application.DoEvents()
+        frmExpl.Hide()
+
+        Assert.Equal("Pack desk and label boxes", NoteText(objMail))
+        Assert.Equal(intNotes + 1, CInt(objNotes.Items.Count))
+    End Sub
+
+    ''' <summary>
+    ''' Issue 17, 3: Add Notes, type, Save; the explorer, active again when the dialog goes, shows the
+    ''' note in its pane.
+    ''' </summary>
+    <Fact>
+    Public Sub PaneShowsTheNoteRightAfterTheDialogSaves()
+        ActivateExplorer()
+        SelectMail(NewMail())
+        ClickViewNotes(Sub(frm)
+                           frm.HtmlEmailNotes.wbHTMLTextBox.SelectedText = "Budget figures"
+                           frm.cmdSave.PerformClick()
+                       End Sub)
+        ActivateExplorer()
+
+        Assert.Equal("Budget figures", Pane().htmlEmailNotes.wbHTMLTextBox.Text)
+        Assert.Equal("DELETE", Pane().cmdDeleteAttach.Tag)
+    End Sub
+
+    ''' <summary>
+    ''' Issue 17, 4: a colour alone, from the pane's note menu, is saved and shown again after
+    ''' selecting the mail again; so is a colour alone saved in the note dialog.
+    ''' </summary>
+    <Fact>
+    Public Sub ColourAloneIsSavedFromThePaneAndTheDialog()
+        Dim objMail As Outlook.MailItem = HTMLTextBoxTests.MailWithNote(g_objApp, "Pack desk")
+
+        SelectMail(objMail)
+        ClickMenu(Pane().htmlEmailNotes, "&Blue")
+        SelectMail(NewMail())
+        SelectMail(objMail)
+        Assert.Equal(Drawing.ColorTranslator.FromOle(RGB(208, 247, 244)), Pane().htmlEmailNotes.BG_Color)
+
+        ClickViewNotes(Sub(frm)
+                           ClickMenu(frm.HtmlEmailNotes, "&Pink")
+                           frm.cmdSave.PerformClick()
+                       End Sub)
+        Assert.Equal(CStr(RGB(253, 208, 251)), GetENProcessedItemProperty(NoteOf(objMail), "EmailNotesColor"))
+    End Sub
+
     ''' <summary>
     ''' A harmless mistake: Print, then Save, on a mail's empty note. Print tells there is nothing to
     ''' print (its message box goes through the win32 stand-in) and opens no print screen; Save makes
