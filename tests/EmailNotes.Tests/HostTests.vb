@@ -61,7 +61,7 @@ Public Class HostTests
             colFields(colFields.FindIndex(Function(c) c.Text = "Subject:") + 1).Text = "Room booking"
             txtNote = CType(g_colInspWrap.Cast(Of clsInspWrap)().Single(Function(w) w.Inspector Is objInsp).TaskPane.ContentControl, TaskPane).htmlEmailNotes.wbHTMLTextBox
             txtNote.Focus()
-            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtNote, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            NotesLinkTests.Raise(txtNote, "OnMouseDown")
             txtNote.AppendText("Ask about the projector")
             ' Back into the mail's text: the pane saves the note as it loses the focus.
             frmInsp.Controls.OfType(Of TextBox)().Single().Focus()

@@ -95,7 +95,7 @@ Public Class NotesPaneTests
 
         SelectMail(objMail)
         objEditor = Pane().htmlEmailNotes.wbHTMLTextBox
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objEditor, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        NotesLinkTests.Raise(objEditor, "OnMouseDown")
         objEditor.SelectedText = "Bring the slides"
         SelectMail(NewMail())
 
@@ -194,12 +194,9 @@ Public Class NotesPaneTests
         Dim objEditor As HTMLTextBox
         Dim strStamped As String
         Dim strToday As String = Format(Now, "dd-MMM-yyyy")
-        Dim frmExpl As New Form
-        frmExpl.Controls.Add(New ListView With {.Dock = DockStyle.Fill})
-
         ' The explorer's window, with the pane docked as the host docks it, so its buttons can be clicked.
-        HostWindow(frmExpl, g_objApp.ActiveExplorer())
-        frmExpl.Show()
+        Dim frmExpl As Form = ShowExplorer()
+
         SelectMail(objMail)
         objEditor = Pane().htmlEmailNotes
         Pane().cmdDate.PerformClick()
@@ -256,14 +253,14 @@ Public Class NotesPaneTests
     <Fact>
     Public Sub SecondEditInThePaneIsSavedIntoTheSameNote()
         Dim objMail As Outlook.MailItem = NewMail()
-        Dim objNotes As Object = g_objApp.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox).Parent.Folders("Veldebex Settings").Folders("EmailNote")
+        Dim objNotes As Object = CreateEmailNotesFolder()
         Dim intNotes As Integer = objNotes.Items.Count
         Dim frmExpl As Form = ShowExplorer()
         Dim objEditor As clsNoteTextBox
 
         SelectMail(objMail)
         objEditor = Pane().htmlEmailNotes.wbHTMLTextBox
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objEditor, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        NotesLinkTests.Raise(objEditor, "OnMouseDown")
         Application.DoEvents()
         objEditor.SelectedText = "Pack desk"
         frmExpl.Controls(0).Focus()
@@ -327,7 +324,7 @@ Public Class NotesPaneTests
     <Fact>
     Public Sub PrintAndSaveOnAnEmptyNoteChangeNothing()
         Dim objMail As Outlook.MailItem = NewMail()
-        Dim objNotes As Object = g_objApp.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox).Parent.Folders("Veldebex Settings").Folders("EmailNote")
+        Dim objNotes As Object = CreateEmailNotesFolder()
         Dim intNotes As Integer = objNotes.Items.Count
         Dim blnPrintShown As Boolean = False
 
