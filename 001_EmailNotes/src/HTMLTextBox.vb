@@ -55,6 +55,9 @@ Public Class HTMLTextBox
             SetFontValues(wbHTMLTextBox)
             m_strText = HTMLToText(m_strHTML)
             wbHTMLTextBox.Text = m_strText
+            ' The caret at the start, as in a new page: otherwise Mono's TextBox selects all of a new
+            ' text when it next gets the focus, and the date or a key typed would replace the note.
+            wbHTMLTextBox.Select(0, 0)
             ' A new note starts a new undo history, as on Windows (Mono's TextBox keeps the old one).
             wbHTMLTextBox.ClearUndo()
             m_strLastText = m_strText

@@ -278,6 +278,30 @@ Public Class NotesPaneTests
     End Sub
 
     ''' <summary>
+    ''' Issue 22: the first click into the pane on a mail without a note, a note typed, then the date
+    ''' button, which takes the focus as it is clicked: the typed note stays, followed by the date.
+    ''' </summary>
+    <Fact>
+    Public Sub DateButtonAfterTypingKeepsTheTypedNote()
+        Dim objMail As Outlook.MailItem = NewMail()
+        Dim frmExpl As Form = ShowExplorer()
+        Dim objEditor As clsNoteTextBox
+
+        SelectMail(objMail)
+        objEditor = Pane().htmlEmailNotes.wbHTMLTextBox
+        objEditor.Focus()
+        NotesLinkTests.Raise(objEditor, "OnMouseDown")
+        objEditor.SelectedText = "Permit note"
+        Pane().cmdDate.Focus()
+        Application.DoEvents()
+        Pane().cmdDate.PerformClick()
+        SelectMail(NewMail())
+        frmExpl.Hide()
+
+        Assert.StartsWith("Permit note " & Format(Now, "dd-MMM-yyyy"), NoteText(objMail).Trim())
+    End Sub
+
+    ''' <summary>
     ''' Issue 17, 3: Add Notes, type, Save; the explorer, active again when the dialog goes, shows the
     ''' note in its pane.
     ''' </summary>
