@@ -220,6 +220,8 @@ Public Class frmExplorer
 
     Private Sub frmExplorer_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         Try
+            ' As on Windows, the closing window takes the focus from its controls before Outlook quits.
+            Focus()
             m_Ribbon.Detach()
             StopOutlook(MailboxFile())
         Catch ex As Exception

@@ -74,4 +74,43 @@ Public Class HostTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Issue 23: a note typed in the explorer's pane on a mail without one, then the main window
+    ''' closed at once: the mailbox it saves holds the note as that mail's note.
+    ''' </summary>
+    <Fact>
+    Public Sub NoteTypedJustBeforeTheMainWindowClosesIsSaved()
+        Dim frmExpl As frmExplorer
+        Dim strMailEID As String
+        Dim txtNote As clsNoteTextBox
+        Dim objSaved As New Outlook.Application
+        Dim strKept As String = MailboxFile() & ".kept"
+        If IO.File.Exists(MailboxFile()) Then IO.File.Move(MailboxFile(), strKept)
+        AddinSetup.ClearProfile()
+        Using tmrTry As Timer = AddinSetup.AnswerDialog(Of frmEvalVersion)(Sub(frm) frm.cmdTry.PerformClick())
+            frmExpl = New frmExplorer(StartOutlook(SampleFile()))
+        End Using
+        Try
+            frmExpl.Show()
+            strMailEID = NotesPaneTests.NewMail().EntryID
+            NotesPaneTests.SelectMail(g_objApp.Session.GetItemFromID(strMailEID))
+            txtNote = NotesPaneTests.Pane().htmlEmailNotes.wbHTMLTextBox
+            txtNote.Focus()
+            NotesLinkTests.Raise(txtNote, "OnMouseDown")
+            txtNote.AppendText("Typed then closed")
+            ' Unsaved, the editor loses the focus after the close, and the pane's save then finds the add-in gone and shows an error.
+            Using tmrError As New Timer With {.Interval = 100, .Enabled = True}
+                AddHandler tmrError.Tick, Sub() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(frm) frm.Modal)?.Close()
+                frmExpl.Close()
+                Application.DoEvents()
+            End Using
+            objSaved.Session.LoadFrom(MailboxFile())
+            Dim objNote As Object = objSaved.Session.GetItemFromID(GetENProcessedItemProperty(objSaved.Session.GetItemFromID(strMailEID), "SSPLENEID1"))
+            Assert.Equal("Typed then closed", New HTMLTextBox With {.HTMLBody = objNote.HTMLBody}.wbHTMLTextBox.Text)
+        Finally
+            IO.File.Delete(MailboxFile())
+            If IO.File.Exists(strKept) Then IO.File.Move(strKept, MailboxFile())
+        End Try
+    End Sub
+
 End Class
