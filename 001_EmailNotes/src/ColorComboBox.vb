@@ -53,11 +53,13 @@ Public Class ColorComboBox
 
         brush = New SolidBrush(Me.BackColor)
         gfx.FillRectangle(brush, e.Bounds)
+        brush.Dispose()
 
         If (e.Index >= 0 And e.Index < mColors.Count) Then
             'Draw Color
             brush = New SolidBrush(CType(mColors(e.Index), Color))
             gfx.FillRectangle(brush, e.Bounds.Left + 2, e.Bounds.Top + 2, boxOffset - 4, boxOffset - 4)
+            brush.Dispose()
 
             'Create highlighting
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
@@ -81,6 +83,9 @@ Public Class ColorComboBox
             'Draw Text
             If (e.Index >= 0) Then
                 gfx.DrawString(s, Me.Font, textBrush, e.Bounds.Left + (boxOffset), e.Bounds.Top)
+            End If
+            If (e.State And DrawItemState.Focus) <> DrawItemState.Focus Then
+                textBrush.Dispose()
             End If
         Else
             gfx.DrawString("Not set", Me.Font, Brushes.Black, e.Bounds.Left, e.Bounds.Top)
