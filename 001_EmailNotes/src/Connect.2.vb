@@ -123,6 +123,7 @@ Partial Public Class Connect
                             ' A failed pane creation is reported per explorer, and the loop
                             ' carries on with the next wrapper.
                             MsgBox("Error " & Err.Number & ": " & ex.Message, vbExclamation + vbOKOnly, "OnStartUpComplete - " & g_AppTitle)
+                            CTP = Nothing
                             Err.Clear()
                         End Try
 
@@ -314,8 +315,8 @@ Partial Public Class Connect
 
             ' The first two characters of the version string pick the major version. For example,
             ' "14.0.7015" gives "14", which maps to 14. "9.0.0" gives "9.", which falls to Case
-            ' Else and is caught by the single-character test. Anything not listed, including
-            ' "15", maps to 0.
+            ' Else and is caught by the single-character test. A version above 14, such as "15",
+            ' maps to its own number, and anything else not listed maps to 0.
             strLeftVersion = Left(g_objOL.Version, 2)
 
             Select Case strLeftVersion
@@ -332,6 +333,8 @@ Partial Public Class Connect
                 Case Else
                     If Left(strLeftVersion, 1) = "9" Then
                         g_OutlookVersion = 9
+                    ElseIf Val(strLeftVersion) > 14 Then
+                        g_OutlookVersion = CInt(Val(strLeftVersion))
                     Else
                         g_OutlookVersion = 0
                     End If
@@ -486,6 +489,7 @@ Partial Public Class Connect
 
 
                 Catch ex As System.Exception
+                    CTP = Nothing
                     ' Error 91 (object variable not set) is cleared silently, which covers m_CTP
                     ' or CTP being Nothing. Any other failure is shown to the user, but the
                     ' explorer is still wrapped below.
@@ -529,6 +533,7 @@ Partial Public Class Connect
         Catch ex As System.Exception
             MsgBox("Error " & Err.Number & ": " & ex.Message, vbExclamation + vbOKOnly, "InspectorClose - " & g_AppTitle)
             Err.Clear()
+        Finally
             If m_olInspector Is Nothing AndAlso m_objOutlook.Explorers.Count = 0 Then
                 If m_blnTeardown = False Then
                     TearDown()
@@ -865,6 +870,7 @@ Partial Public Class Connect
         Catch ex As System.Exception
             Err.Clear()
         Finally
+            If Not frmTemp Is Nothing Then frmTemp.Dispose()
             frmTemp = Nothing
         End Try
 
