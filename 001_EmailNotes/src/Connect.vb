@@ -292,6 +292,7 @@ Public Class Connect
                             CTP.Visible = False
                         Catch ex As Exception
                             MsgBox("Error " & Err.Number & ": " & ex.Message, vbExclamation + vbOKOnly, "OnStartUpComplete - " & g_AppTitle)
+                            CTP = Nothing
                             Err.Clear()
                         End Try
                         objExplWrap.TaskPane = CTP
@@ -464,7 +465,7 @@ Public Class Connect
                 ' Send To mail start: opens an explorer, then re-runs InitHandler and loads the
                 ' license before the start-up screens.
                 If SendToMailRecipient() = True And g_OutlookVersion > 10 Then
-                    CObj(m_colExplorers).NewExplorer()
+                    m_colExplorers.Add(m_objOutlook.GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox), Outlook.OlFolderDisplayMode.olFolderDisplayNormal)
                     InitHandler()
                     gLicenced = LicenseLoad()
                     ' A stored key that DisabledUnlockCode flags overrides a license that
@@ -739,9 +740,10 @@ L1:
                         CTP = Nothing
                     End If
                 Catch objEx As Exception
+                    CTP = Nothing
                     ' Error 91 (object variable not set), as when m_CTP is still Nothing, is
-                    ' cleared without a message. The explorer is still wrapped below with whatever
-                    ' CTP holds.
+                    ' cleared without a message. The explorer is still wrapped below, without a
+                    ' pane.
                     If Err.Number.Equals(91) Then
                         Err.Clear()
                     Else
@@ -892,8 +894,8 @@ L1:
     End Sub
 
     ''' <summary>
-    ''' Follows the active inspector. Teardown is considered only when reading ActiveInspector fails
-    ''' and no explorer remains.
+    ''' Follows the active inspector. Teardown follows when no inspector is active and no explorer
+    ''' remains.
     ''' </summary>
     Private Sub m_olInspector_Close() Handles m_olInspector.Close
         m_olInspector = Nothing
@@ -902,6 +904,7 @@ L1:
         Catch objEx As Exception
             MsgBox("Error " & Err.Number & ": " & objEx.Message, vbExclamation + vbOKOnly, "InspectorClose - " & g_AppTitle)
             Err.Clear()
+        Finally
             If m_olInspector Is Nothing AndAlso m_objOutlook.Explorers.Count = 0 Then
                 If Not m_blnTeardown Then Call TearDown()
             End If
@@ -1091,8 +1094,10 @@ L1:
 
                         strClipBoardString = s.ToString()
 
-                        System.Windows.Forms.Clipboard.SetText(strClipBoardString, System.Windows.Forms.TextDataFormat.Html)
-                        System.Windows.Forms.Clipboard.SetText(clsEN.NotesPlainText, System.Windows.Forms.TextDataFormat.Text)
+                        Dim objClipData As New System.Windows.Forms.DataObject
+                        objClipData.SetText(strClipBoardString, System.Windows.Forms.TextDataFormat.Html)
+                        objClipData.SetText(clsEN.NotesPlainText, System.Windows.Forms.TextDataFormat.Text)
+                        System.Windows.Forms.Clipboard.SetDataObject(objClipData, True)
 
                     Else
                         MsgBox("The Note for this email was not found." & vbNewLine & vbNewLine & "No text was copied", vbInformation, "Copy To Clipboard - " & g_AppTitle)
@@ -1570,6 +1575,7 @@ L1:
         Catch
             Err.Clear()
         Finally
+            If Not frmAboutBox Is Nothing Then frmAboutBox.Dispose()
             frmAboutBox = Nothing
         End Try
         Try

@@ -63,6 +63,10 @@ Namespace Microsoft.Office.Interop.Outlook
         olEditorWord = 4
     End Enum
 
+    Public Enum OlFolderDisplayMode
+        olFolderDisplayNormal = 0
+    End Enum
+
     Public Enum OlWindowState
         olMaximized = 0
         olNormalWindow = 2

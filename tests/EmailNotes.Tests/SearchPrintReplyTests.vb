@@ -229,7 +229,7 @@ Public Class SearchPrintReplyTests
 
     ''' <summary>
     ''' The item context menu offers Copy Note to Clipboard on a mail with a note only; its click puts
-    ''' the note's text on the clipboard.
+    ''' the note on the clipboard, as text and as HTML.
     ''' </summary>
     <Fact>
     Public Sub CopyNoteToClipboardFromTheContextMenu()
@@ -240,6 +240,7 @@ Public Class SearchPrintReplyTests
         Assert.Null(ContextMenuCopy(objOther))
         ContextMenuCopy(objMail).Execute()
         Assert.Equal("Clipboard note" & vbCrLf & "line two", Clipboard.GetText())
+        Assert.Contains("Clipboard note", Clipboard.GetText(TextDataFormat.Html))
     End Sub
 
     ''' <summary>
