@@ -438,7 +438,7 @@ Public Class TaskPane
             myNote = New clsEmailNotes
             myNote.AddLinkToNote(e.ClickedItem.Tag.ToString, m_oMail)
             myNote = Nothing
-            Init(m_oMail)
+            Init(m_oMail, blnInspectorWindow)
         Catch ex As Exception
         Finally
             myNote = Nothing
@@ -597,7 +597,7 @@ Public Class TaskPane
         ' search.
         If (objNote IsNot Nothing AndAlso objNote.Found AndAlso (String.Concat(objNote.NoteEntryID, "") <> "")) Then
             OpenSearchScreen(objNote.NoteEntryID)
-            Init(m_oMail)
+            Init(m_oMail, blnInspectorWindow)
         End If
     End Sub
 
