@@ -242,6 +242,7 @@ Partial Public Class TaskPane
 
         If (htmlEmailNotes.IsOtherFormsOpen) Then Exit Sub
 
+        Dim blnWasBugState As Boolean = blnMS2013BugState
         blnMS2013BugState = blnCannotRetrieveEntryID
 
         ' When the EntryID cannot be read, the editor is hidden and the buttons are disabled. The
@@ -258,9 +259,9 @@ Partial Public Class TaskPane
             pnlButtons.Enabled = True
         End If
 
-        ' Same mail instance: the note is not reloaded. The bug-state display above is still
-        ' updated.
-        If (oMailItem Is m_oMail) Then
+        ' Same mail instance: the note is not reloaded unless the previous call left the pane in
+        ' the bug state. The bug-state display above is still updated.
+        If (oMailItem Is m_oMail) AndAlso Not blnWasBugState Then
             Exit Sub
         End If
 
@@ -575,7 +576,7 @@ Partial Public Class TaskPane
                 objNote = Nothing
 
                 ' Reloads the pane so the newly linked note is shown.
-                Init(m_oMail, False)
+                Init(m_oMail, blnInspectorWindow)
             End If
         Catch ex As Exception
 
@@ -722,7 +723,7 @@ Partial Public Class TaskPane
                 ' The empty-string concatenation makes a Nothing EntryID compare as empty.
                 If (Not objNote.NoteEntryID & "" = "") Then
                     OpenSearchScreen(objNote.NoteEntryID)
-                    Init(m_oMail, False)
+                    Init(m_oMail, blnInspectorWindow)
                 End If
             End If
         End If

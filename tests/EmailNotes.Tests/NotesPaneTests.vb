@@ -76,6 +76,10 @@ Public Class NotesPaneTests
         SelectMail(objWith)
         Assert.Equal("Call <Bob>", Pane().htmlEmailNotes.wbHTMLTextBox.Text)
         Assert.Equal("DELETE", Pane().cmdDeleteAttach.Tag)
+        ' A selection whose EntryID cannot be read blanks the pane; the same mail again shows its note.
+        Pane().ReLoad(Nothing, True)
+        Pane().ReLoad(objWith)
+        Assert.Equal("Call <Bob>", Pane().htmlEmailNotes.wbHTMLTextBox.Text)
         SelectMail(objWithout)
         Assert.True(Pane().htmlEmailNotes.IsBlankNote)
         Assert.Equal("ADD", Pane().cmdDeleteAttach.Tag)
