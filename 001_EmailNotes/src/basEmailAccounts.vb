@@ -113,7 +113,10 @@ Module basEmailAccounts
                 If objStore.StoreKind = 3 Then
                     Return CStr(objStore.Owner.SmtpAddress)
                 End If
+                GoTo STORE_DONE
 NEXT_STORE:
+                Resume STORE_DONE
+STORE_DONE:
                 Err.Clear()
             Next
 
