@@ -155,7 +155,7 @@ EmailNotesButtonClicked_Err:
             Else 'this condition should never be reached
                 If IsReceivedMail(oMailItem) Or IsSentMail(oMailItem) Then
                     objParentStore = oMailItem.Parent
-                    objParentFolder = basGlobals.golApp.GetNamespace("MAPI").GetFolderFromID(objParentStore.StoreID.ToString)
+                    objParentFolder = basGlobals.golApp.GetNamespace("MAPI").GetFolderFromID(objParentStore.EntryID.ToString, objParentStore.StoreID.ToString)
 
                     If DetectPublic(GetFolderPath(objParentFolder)) Then
                         blnIsStorePublic = True
@@ -191,6 +191,7 @@ EmailNotesButtonClicked_Err:
         End If
 
 OpenNoteForm_Exit:
+        frmNote.Dispose()
         frmNote = Nothing
         objEN = Nothing
         oMailItem = Nothing
@@ -1066,9 +1067,9 @@ RespondUsingNotes_Exit:
                 End If
                 MailItemMove = tmpMailItem
                 tmpMailItem = Nothing
+            Else
+                MailItemMove = oMailItem
             End If
-
-            MailItemMove = oMailItem
         Else
             MailItemMove = Nothing
         End If
@@ -1510,6 +1511,7 @@ CheckIfFolderHasUserProperty_Error:
                 stremailhtml = ReadFile(strTempFolder & "\SearchEN HTML Preview.html")
 
             End If
+            stremailhtml = oMailItem.HTMLBody
             For Each oAttachment In oAttachments
                 If (oAttachment.Fields(923926559) = "") And (oAttachment.Fields(923992095) = "") Then
                     'It's Not An Embedded Inline Attachment -- DO NOTHING
@@ -1530,7 +1532,7 @@ CheckIfFolderHasUserProperty_Error:
                 End If
             Next oAttachment
 
-            stremailhtml = RewriteHTMLFileForPreview(oMailItem.HTMLBody, oMailItem)
+            stremailhtml = RewriteHTMLFileForPreview(stremailhtml, oMailItem)
             If Not strFileName = "" Then
                 If CreateFile(strTempFolder & "\" & strFileName & ".html", stremailhtml) = True Then
                     GetHTMLFileENSearch = strTempFolder & "\" & strFileName & ".html"
@@ -1926,19 +1928,17 @@ ViewDriver_Error:
         Select Case Err.Number
 
             Case -2147467259
-                Err.Clear()
-
                 If lngLoopCnt < 3 Then
-                    GoTo TryAppendView
+                    Err.Clear()
+                    Resume TryAppendView
                 End If
                 MessageBox4Word("Error " & Err.Number & ": " & Err.Description, vbCritical, "basEmailNotes.ViewDriver - " & g_AppTitle)
 
             Case Else
                 If Err.Description = "The specified view cannot be found." Then
-                    Err.Clear()
-
                     If lngLoopCnt < 3 Then
-                        GoTo TryAppendView
+                        Err.Clear()
+                        Resume TryAppendView
                     End If
                     MessageBox4Word("Error " & Err.Number & ": " & Err.Description, vbCritical, "basEmailNotes.ViewDriver - " & g_AppTitle)
 
