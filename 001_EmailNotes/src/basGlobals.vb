@@ -617,8 +617,10 @@ ShowEMWindow:
             If Not oStore Is Nothing Then
                 On Error Resume Next
                 Application.DoEvents()
+                Dim blnIsGoogle As Boolean = False
                 ' InStr follows Option Compare Text here, so "\\Google" also matches.
-                If oStore.Session.CurrentUser.Type = "GOOG" Or InStr(1, oStore.IPMRootFolder.FolderPath, "\\google") > 0 Then
+                blnIsGoogle = (oStore.Session.CurrentUser.Type = "GOOG" Or InStr(1, oStore.IPMRootFolder.FolderPath, "\\google") > 0)
+                If blnIsGoogle Then
                     myRTN = True
                     ' gblnGoogleApp is only ever set to True here, never cleared. Both branches
                     ' stop at the first matching store.
@@ -1067,6 +1069,7 @@ ErrHandler:
         End If
 
         For myCount = 1 To oMailEx.Recipients.Count
+            strEmailAddr = ""
             On Error Resume Next
             myAddr = oMailEx.Recipients(myCount).Name
             myAddrEntry = oMailEx.Recipients(myCount).AddressEntry
