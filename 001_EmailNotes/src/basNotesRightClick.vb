@@ -42,9 +42,8 @@ Module basNotesRightClick
         Dim strLeft As String 'Before deleting
         Dim strRight As String 'After deleting
         Try
-            ' Length compared with Nothing means Length compared with 0, so this runs only when
-            ' the box holds text.
-            If Not tb.Text.ToString.Length.Equals(Nothing) Then
+            ' This runs only when some text is selected.
+            If tb.SelectionLength > 0 Then
                 Clipboard.Clear()
                 Clipboard.SetText(tb.SelectedText, TextDataFormat.Text)
                 ' Mid counts from 1 while SelectionStart counts from 0. For "abcdef" with start 2
@@ -111,6 +110,7 @@ Module basNotesRightClick
             MsgBox("Error: " & ex.Message, MsgBoxStyle.Critical, "Error occurred in performing the action - " & g_AppTitle)
             Err.Clear()
         Finally
+            frmSettingScreen.Dispose()
             frmSettingScreen = Nothing
         End Try
     End Sub
@@ -282,7 +282,7 @@ ChangeNoteColor_Error:
                 objABC = New frmPrintChoice
                 objABC.SetPrintProperties(strHTMLNotes, strSender, strListOfRec, strSubject, strFromDate, m_oMail)
                 objABC.ShowDialog()
-
+                objABC.Dispose()
                 objABC = Nothing
             Else
                 MessageBox.Show("There are no notes to print.", "Print Notes - " & g_AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
