@@ -349,7 +349,7 @@ ErrHandler:
             If PrintSel = 0 Then
                 Dim dlgPrintDial As Object
                 ' 88 is Word's wdDialogFilePrint. Display only shows the dialog and returns -1 for
-                ' OK, so printing is done by the explicit PrintOut.
+                ' OK, so printing is done by Execute, which applies the chosen settings.
                 dlgPrintDial = WObj.Dialogs(88)
                 lngWindHwnd = FindWindow("OPUSAPP", "ToPrint.html - zEmailNotesToPrint")
                 If CLng(lngWindHwnd) <= 0 Then
@@ -362,9 +362,10 @@ ErrHandler:
                 End If
                 If dlgPrintDial.Display = -1 Then
                     WObj.Visible = False
-                    ' Background printing is off, so PrintOut returns only after the job is
+                    ' Background printing is off, so Execute returns only after the job is
                     ' spooled. Close and Quit follow right after it.
-                    WDoc.PrintOut(False)
+                    dlgPrintDial.Background = False
+                    dlgPrintDial.Execute()
                 Else
                     WObj.Visible = False
                     GoTo L_EXIT

@@ -80,7 +80,7 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     ''' <summary>The print dialog: Display asks the user to print the open document; -1 for OK, 0 for
-    ''' Cancel.</summary>
+    ''' Cancel. Execute prints it.</summary>
     Public Class Dialog
         Private ReadOnly m_Word As Application
 
@@ -93,6 +93,13 @@ Namespace Microsoft.Office.Interop.Word
                                                                                           Windows.Forms.MessageBoxButtons.OKCancel)
             Return If(intAnswer = Windows.Forms.DialogResult.OK, -1, 0)
         End Function
+
+        Public Property Background As Boolean
+
+        ''' <summary>Prints the active document, the one opened last.</summary>
+        Public Sub Execute()
+            m_Word.Documents.m_List.Last().PrintOut(Background)
+        End Sub
     End Class
 
 End Namespace
