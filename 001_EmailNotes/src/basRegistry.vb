@@ -93,6 +93,7 @@ Module basRegistry
         ElseIf section = -2147483646 Then
             rkResult = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key_name)
         End If
+        If rkResult Is Nothing Then Exit Sub
 
         ' Determine how many items Value and Key Items  are in registry.
         Dim arrItems() As String = rkResult.GetValueNames()
@@ -189,6 +190,7 @@ GetKeyError:    ' Cleanup after an error has occurred.
             value_name = Space(name_length)
             value_length = 1024
             On Error Resume Next
+            results = ERROR_NO_MORE_ITEMS
             results = RegEnumValue(key_handle, value_num, value_name, name_length, 0, value_type, bData(1), value_length)
 
             ' Exit the loop if we're done.
@@ -202,15 +204,16 @@ GetKeyError:    ' Cleanup after an error has occurred.
             ' name_length now holds the characters written, not counting the NUL, so the padding
             ' from Space is cut off.
             value_name = Left$(value_name, name_length)
+            value = ""
 
             ' Store the value.
             Select Case value_type
                 Case 3
                     ' REG_BINARY
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
 
                 Case 4
@@ -220,70 +223,70 @@ GetKeyError:    ' Cleanup after an error has occurred.
                     Format(Hex(bData(2)), "00") & _
                     Format(Hex(bData(1)), "00")
 
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
                 Case 5
                     'REG_DWORD_BIG_ENDIAN
 
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
                 Case 2
                     'REG_EXPAND_SZ
 
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
                 Case 9
                     'REG_FULL_RESOURCE_DESCRIPTOR
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
                 Case 6
                     ' REG_LINK
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
                 Case 7
                     'REG_MULTI_SZ
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
                 Case 0
                     'REG_NONE
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
 
                 Case 8
                     'REG_RESOURCE_LIST
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
 
                 Case 10
                     'REG_RESOURCE_REQUIREMENTS_LIST
-                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 1) + 1)
+                    ReDim Preserve arrRegInfo(1, UBound(arrRegInfo, 2) + 1)
 
-                    arrRegInfo(0, UBound(arrRegInfo, 1)) = value_name
-                    arrRegInfo(1, UBound(arrRegInfo, 1)) = value
+                    arrRegInfo(0, UBound(arrRegInfo, 2)) = value_name
+                    arrRegInfo(1, UBound(arrRegInfo, 2)) = value
 
                 Case 1
                     ' REG_SZ
@@ -312,7 +315,9 @@ GetKeyError:    ' Cleanup after an error has occurred.
 
     End Sub
 
-    Public Function QueryValueEx(ByVal lhKey As Long, ByVal szValueName As String, ByVal vValue As Object) As Long
+    Private Declare Function RegQueryValueExInt Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As Integer, ByRef lpcbData As Integer) As Integer
+
+    Public Function QueryValueEx(ByVal lhKey As Long, ByVal szValueName As String, ByRef vValue As Object) As Long
         Dim cch As Long
         Dim lrc As Long
         Dim lType As Long
@@ -344,7 +349,7 @@ GetKeyError:    ' Cleanup after an error has occurred.
                 End If
 
             Case REG_DWORD
-                lrc = RegQueryValueExLong(lhKey, szValueName, 0&, lType, lValue, cch)
+                lrc = RegQueryValueExInt(lhKey, szValueName, 0, lType, lValue, cch)
 
                 If lrc = ERROR_SUCCESS Then
                     vValue = lValue
@@ -388,6 +393,7 @@ QueryValueExError:
             arrRegInfo(1, arrRegInfo.GetUpperBound(1)) = registryKey.GetValue(sKeyName).ToString
             index = 1
         Next
+        registryKey.Close()
     End Sub
 
 End Module
