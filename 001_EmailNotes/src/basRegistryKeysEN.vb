@@ -451,6 +451,11 @@ Module basRegistryKeysEN
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If MyRegKey IsNot Nothing Then
+                MyRegKey.Close()
+            End If
+            MyRegKey = Nothing
         End Try
     End Function
     Public Function GetSearchNotes() As Boolean
