@@ -6,7 +6,7 @@ Module basWordMail
   Private Declare Function MessageBox Lib "user32" Alias _
           "MessageBoxA" (hwnd As Integer, ByVal lpText As _
           String, ByVal lpCaption As String, _
-          ByVal wType As Integer) As Long
+          ByVal wType As Integer) As Integer
   Declare Function GetForegroundWindow Lib "user32" () As IntPtr
   Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Integer) As Integer
 
