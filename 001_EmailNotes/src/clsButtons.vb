@@ -50,7 +50,7 @@ Public Class clsButtons
             oCom.WordEditorVariablesSet(gRDOSession, , gDemo, gblnGoogleApp, gDataFile, g_OutlookVersion, g_AppTitle)
         End If
 
-        Marshal.ReleaseComObject(golApp)
+        golApp = Nothing
         Marshal.ReleaseComObject(oOutlook) : oOutlook = Nothing
         oAddIn = Nothing
         oCom = Nothing
