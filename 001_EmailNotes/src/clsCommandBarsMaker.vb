@@ -121,9 +121,9 @@ Public Class clsCommandBarsMaker
                 .Style = Style
                 .BeginGroup = ShowDivider
                 .Tag = Tag
-                ' Menus and buttons store ProgID as given; only the combo box wraps it in "<!"
+                ' Menus and buttons store ProgID as given; only the combo box wraps it in "!<"
                 ' and ">".
-                .OnAction = "<!" & ProgID & ">"
+                .OnAction = "!<" & ProgID & ">"
                 .TooltipText = TipText
             End With
         End If
