@@ -1047,6 +1047,7 @@ L1:
 
                                         DetEmailEIDs = Nothing
                                         DetEmailEIDs = New ArrayList
+                                        ConvIDs.Clear()
 
                                         oNoteItem = Nothing
                                     Loop
@@ -1868,6 +1869,7 @@ L1:
                     oPost = golApp.GetNamespace("MAPI").GetItemFromID(vsfrmConfirmAutoAddPrompt.strNoteEID)
                 End If
 
+                vsfrmConfirmAutoAddPrompt.Dispose()
                 vsfrmConfirmAutoAddPrompt = Nothing
 
                 ' Settings changed in the dialog are stored only for condition 1.
@@ -1888,6 +1890,7 @@ L1:
 
         Catch ex As Exception
             Err.Clear()
+            If vsfrmConfirmAutoAddPrompt IsNot Nothing Then vsfrmConfirmAutoAddPrompt.Dispose()
             vsfrmConfirmAutoAddPrompt = Nothing
             dblReturnProceed = False
 
@@ -1950,7 +1953,7 @@ L1:
 
                 strSenders = String.Join(";", arlSenAdd)
 
-                If Not strSenderEmail Is Nothing AndAlso Not strSenders.Contains(strSenderEmail) Then
+                If Not strSenderEmail Is Nothing AndAlso Not (";" & strSenders & ";").Contains(";" & strSenderEmail & ";") Then
                     strSenders = strSenderEmail & ";" & strSenders
                 End If
 
@@ -1966,7 +1969,7 @@ L1:
                         For intWord = 0 To strENEmailAddr.Length - 1
                             If Trim(strENEmailAddr(intWord)).Equals("") Then Continue For
 
-                            If Not strSenders.Contains(strENEmailAddr(intWord)) Then
+                            If Not (";" & strSenders & ";").Contains(";" & strENEmailAddr(intWord) & ";") Then
                                 strSenders = strSenders & ";" & strENEmailAddr(intWord)
                             End If
                         Next

@@ -112,7 +112,7 @@ Public Class LinkUpkeepTests
 
     ''' <summary>
     ''' A new mail with a note, sent: the copy in Sent Items keeps the note, which the move out of the
-    ''' Outbox gives the correspondents' addresses.
+    ''' Outbox gives the correspondents' addresses. A stored address inside a longer one is kept.
     ''' </summary>
     <Fact>
     Public Sub SentMailKeepsItsNoteWithItsAddresses()
@@ -125,6 +125,14 @@ Public Class LinkUpkeepTests
         Assert.Same(Folder(Outlook.OlDefaultFolders.olFolderSentMail), objMail.Parent)
         Assert.Same(objNote, NoteOf(objMail))
         Assert.Contains(";alice.baker@northwind.example;", GetENProcessedItemProperty(objNote, "ENEmailAddress"))
+
+        ' The note linked to a sent mail whose address holds the stored one keeps both.
+        Dim objLonger As Outlook._MailItem = m_Setup.OutlookApp.CreateItem(Outlook.OlItemType.olMailItem)
+        objLonger.To = "malice.baker@northwind.example"
+        objLonger.Send()
+        Call New clsEmailNotes().AddLinkToNote(objNote.EntryID, objLonger)
+        Assert.Contains(";alice.baker@northwind.example;", GetENProcessedItemProperty(objNote, "ENEmailAddress"))
+        Assert.Contains(";malice.baker@northwind.example;", GetENProcessedItemProperty(objNote, "ENEmailAddress"))
     End Sub
 
     ''' <summary>
