@@ -346,6 +346,7 @@ Friend Class clsInspWrap
                 Exit Sub
             ElseIf m_blnWord Then
                 LoadAddin(m_objInsp)
+                m_Startup = False
                 Exit Sub
             End If
 
