@@ -40,14 +40,15 @@ Public Class clsLinkNotes
 
         Catch ex As System.Exception
             MsgBox("Error: " & ex.Message, MsgBoxStyle.Information, "clsLinkNotes.Initialize - " & g_AppTitle)
-            ' If ReadXml fails, dsLinkNotes is no longer Nothing, so later calls will not read the
-            ' file again.
+            ' If ReadXml fails, dsLinkNotes is reset to Nothing, so a later call reads the file
+            ' again.
+            dsLinkNotes = Nothing
             Err.Clear()
         End Try
     End Sub
 
     ''' <summary>
-    ''' Loads into colNotes up to 8 notes linked to the mail's correspondent, oldest link first. It
+    ''' Loads into colNotes up to 8 notes linked to the mail's correspondent, newest link first. It
     ''' deletes a row when its note cannot be opened, lives outside the settings folder, cannot be
     ''' read, falls beyond the cap or is a duplicate. The store is then rewritten.
     ''' </summary>
@@ -95,9 +96,9 @@ Public Class clsLinkNotes
 
             intStep = 3
             ' Single quotes are doubled for the filter expression, so o'neil@x is sent as
-            ' 'o''neil@x'. The ascending date order means the cap keeps the oldest links.
+            ' 'o''neil@x'. The descending date order means the cap keeps the newest links.
             drFiltered = dsLinkNotes.Tables("tblNotes").Select( _
-                "strEmailAddress = '" & Replace(strEmailAddress, "'", "''") & "'", "dtmDate ASC")
+                "strEmailAddress = '" & Replace(strEmailAddress, "'", "''") & "'", "dtmDate DESC")
 
             intStep = 4
             ' With no rows there is nothing to prune, but the store is still accepted and saved.
@@ -106,8 +107,8 @@ Public Class clsLinkNotes
             Else
                 ' Initialize the Folder variable so we can catch errors
                 intStep = 6
-                ' A failure to get the settings folder is swallowed here so it does not abort the
-                ' load.
+                ' A failure to get the settings folder ends the load without pruning, so no rows
+                ' are deleted.
                 Try
                     oFolder = CreateProgSettingsFolder()
                     strCurrOutlookFolder = oFolder.EntryID
@@ -115,6 +116,7 @@ Public Class clsLinkNotes
                     Err.Clear()
                     oFolder = Nothing
                     strCurrOutlookFolder = ""
+                    Return False
                 End Try
 
                 ' drFiltered is an array taken from Select, so removing table rows inside this
@@ -252,7 +254,7 @@ Public Class clsLinkNotes
             If pstSafe IsNot Nothing Then
                 ' The timestamp is rounded down to the minute by formatting and parsing it back in
                 ' the current culture, so 14:37:52 is stored as 14:37:00.
-                dtmTimestamp = CType(Format(Now(), "dd-MMM-yyyy hh:mm tt"), Date)
+                dtmTimestamp = CType(Format(Now(), "dd-MMM-yyyy HH:mm"), Date)
                 strNotesTopic = pstSafe.Subject.ToString
                 strEmailAddress = SenderEmail(enRedemption, True)
                 strNotesContent = pstSafe.Body.ToString()
