@@ -32,27 +32,27 @@ Public Class clsMenuImage
    Const MF_CHECKED = &H8&
 
    ' Declarations ***************************************************************
-   Private Declare Function GetMenu Lib "user32" (ByVal hwnd As Long) As Long
-   Private Declare Function GetSubMenu Lib "user32" (ByVal hMenu As Long, ByVal nPos As Long) As Long
-   Private Declare Function GetMenuItemID Lib "user32" (ByVal hMenu As Long, ByVal nPos As Long) As Long
-   Private Declare Function SetMenuItemBitmaps Lib "user32" (ByVal hMenu As Long, ByVal nPosition As Long, ByVal wFlags As Long, ByVal hBitmapUnchecked As Long, ByVal hBitmapChecked As Long) As Long
-   Private Declare Function GetMenuItemCount Lib "user32" (ByVal hMenu As Long) As Long
-   Private Declare Function GetMenuState Lib "user32" (ByVal hMenu As Long, ByVal wID As Long, ByVal wFlags As Long) As Long
-   Private Declare Function CheckMenuRadioItem Lib "user32" (ByVal hMenu As Long, ByVal un1 As Long, ByVal un2 As Long, ByVal un3 As Long, ByVal un4 As Long) As Long
+   Private Declare Function GetMenu Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
+   Private Declare Function GetSubMenu Lib "user32" (ByVal hMenu As IntPtr, ByVal nPos As Integer) As IntPtr
+   Private Declare Function GetMenuItemID Lib "user32" (ByVal hMenu As IntPtr, ByVal nPos As Integer) As Integer
+   Private Declare Function SetMenuItemBitmaps Lib "user32" (ByVal hMenu As IntPtr, ByVal nPosition As Integer, ByVal wFlags As Integer, ByVal hBitmapUnchecked As IntPtr, ByVal hBitmapChecked As IntPtr) As Integer
+   Private Declare Function GetMenuItemCount Lib "user32" (ByVal hMenu As IntPtr) As Integer
+   Private Declare Function GetMenuState Lib "user32" (ByVal hMenu As IntPtr, ByVal wID As Integer, ByVal wFlags As Integer) As Integer
+   Private Declare Function CheckMenuRadioItem Lib "user32" (ByVal hMenu As IntPtr, ByVal un1 As Integer, ByVal un2 As Integer, ByVal un3 As Integer, ByVal un4 As Integer) As Integer
 
    Public Sub New()
       Class_Initialize()
    End Sub
 
    ''' <summary>
-   ''' iMenu and iSubMenu are 1-based, matching the i + 1, j + 1 lookup in CreateMenu. Keys have no
-   ''' separator, so menu 1 item 12 and menu 11 item 2 both give KEY112. The second Add then raises
-   ''' a duplicate key error and returns False.
+   ''' iMenu and iSubMenu are 1-based, matching the i + 1, j + 1 lookup in CreateMenu. Keys separate
+   ''' the two numbers, so menu 1 item 12 and menu 11 item 2 stay distinct. Adding the same position
+   ''' twice raises a duplicate key error and returns False.
    ''' </summary>
    Public Function AddIcon(ByVal oImage As stdole.StdPicture, ByVal iMenu As Integer, ByVal iSubMenu As Integer) As Boolean
       On Error GoTo ErrHand
       AddIcon = True
-      oPics.Add(oImage, "KEY" & CStr(iMenu) & CStr(iSubMenu))
+      oPics.Add(oImage, "KEY" & CStr(iMenu) & "_" & CStr(iSubMenu))
       Exit Function
 ErrHand:
       MsgBox(Err.Description, vbCritical, "Easy Menu Images Error!")
@@ -83,7 +83,7 @@ ErrHand:
             On Error Resume Next
             ' A missing key raises an error in the Collection lookup. Resume Next skips it,
             ' leaving items without an added image unchanged.
-            lngRet = SetMenuItemBitmaps(lngMenu, lngMenuItemID, 0&, oPics("KEY" & i + 1 & j + 1), oPics("KEY" & i + 1 & j + 1))
+            lngRet = SetMenuItemBitmaps(lngMenu, lngMenuItemID, 0&, oPics("KEY" & i + 1 & "_" & j + 1), oPics("KEY" & i + 1 & "_" & j + 1))
             On Error GoTo ErrHand
 
          Next
