@@ -139,14 +139,12 @@ Public Class clsStoreWrap
                     End If
 
                     ' Newer versions ask the store for its own default Deleted Items folder. Older
-                    ' ones look the folder up by the name "Deleted Items" under the root. Because
-                    ' On Error GoTo 0 is active here, a missing folder with that name raises an
-                    ' error.
+                    ' ones ask the wrapped Redemption store for its default Deleted Items folder.
                     If g_OutlookVersion > 12 Then
                         strCurrentItemEID = olNewItem.Parent.Store.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderDeletedItems).EntryID.ToString
                     Else
-                        ' use name for backwards compatibility
-                        strCurrentItemEID = olNewItem.Parent.Store.GetRootFolder().Folders("Deleted Items").EntryID.ToString
+                        ' use the Redemption store for backwards compatibility
+                        strCurrentItemEID = CObj(m_objStore).GetDefaultFolder(Outlook.OlDefaultFolders.olFolderDeletedItems).EntryID.ToString
                     End If
 
                     ' Only an email whose parent folder is its store's Deleted Items folder has
@@ -396,8 +394,8 @@ CleanUp:
         If g_OutlookVersion > 12 Then
             strDeletedItemsEID = olFolder.Store.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderDeletedItems).EntryID.ToString
         Else
-            ' use name for backwards compatibility
-            strDeletedItemsEID = olFolder.Store.GetRootFolder.Folders("Deleted Items").EntryID.ToString
+            ' use the Redemption store for backwards compatibility
+            strDeletedItemsEID = CObj(m_objStore).GetDefaultFolder(Outlook.OlDefaultFolders.olFolderDeletedItems).EntryID.ToString
         End If
 
         ' The destination folder decides the deleted flag. This is the same comparison the created
