@@ -392,8 +392,13 @@ Public Class frmConfirmAutoAddPrompt
         Try
             If CBool(IIf(blnNext, IIf(intCurSuggestIndex < arlNoteEntryIDs.Count, True, False), IIf(intCurSuggestIndex > 1, True, False))) Then
                 intCurSuggestIndex = CInt(IIf(blnNext, intCurSuggestIndex + 1, intCurSuggestIndex - 1))
-                oPost = CType(golApp.GetNamespace("MAPI").GetItemFromID(arlNoteEntryIDs(intCurSuggestIndex - 1).NoteEID.ToString), Outlook.PostItem)
-                HtmlNotes.HTMLBody = oPost.HTMLBody
+                Try
+                    oPost = CType(golApp.GetNamespace("MAPI").GetItemFromID(arlNoteEntryIDs(intCurSuggestIndex - 1).NoteEID.ToString), Outlook.PostItem)
+                    HtmlNotes.HTMLBody = oPost.HTMLBody
+                Catch exItem As Exception
+                    HtmlNotes.HTMLBody = "<HTML><BODY>This note could not be found. It may have been moved or deleted.</BODY></HTML>"
+                    Err.Clear()
+                End Try
             End If
             lblxofy.Text = intCurSuggestIndex & " of " & arlNoteEntryIDs.Count
             lblxofy.Tag = intCurSuggestIndex
