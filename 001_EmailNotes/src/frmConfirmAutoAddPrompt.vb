@@ -257,7 +257,7 @@ Public Class frmConfirmAutoAddPrompt
 
             Else
                 m_blnSaveToReg = False
-                m_blnPrompt = False
+                m_blnPrompt = True
                 m_blnSettingLink = True
             End If
 
@@ -394,11 +394,16 @@ Public Class frmConfirmAutoAddPrompt
             ' not reloaded, but the label and buttons are still refreshed.
             If CBool(IIf(blnNext, IIf(intXofY < arlNoteEntryIDs.Count, True, False), IIf(intXofY > 1, True, False))) Then
                 intXofY = CInt(IIf(blnNext, intXofY + 1, intXofY - 1))
-                oPost = CType(golApp.GetNamespace("MAPI").
-                                GetItemFromID(arlNoteEntryIDs.Item(intXofY - 1).NoteEID.ToString(), Missing.Value), PostItem)
                 ' Only the preview body changes. The list and position stay the source of truth
                 ' for which note is selected.
-                HtmlNotes.HTMLBody = oPost.HTMLBody
+                Try
+                    oPost = CType(golApp.GetNamespace("MAPI").
+                                    GetItemFromID(arlNoteEntryIDs.Item(intXofY - 1).NoteEID.ToString(), Missing.Value), PostItem)
+                    HtmlNotes.HTMLBody = oPost.HTMLBody
+                Catch exItem As System.Exception
+                    HtmlNotes.HTMLBody = "<HTML><BODY>This note could not be found. It may have been moved or deleted.</BODY></HTML>"
+                    Err.Clear()
+                End Try
             End If
 
             lblxofy.Text = intXofY & " of " & arlNoteEntryIDs.Count
