@@ -48,6 +48,7 @@ Public Class frmConfirmNoteAdd
         Catch ex As Exception
             If lngError = 3 Then
                 Err.Clear()
+                txtNotes.ContextMenuStrip = cmsEmptyContextMenu
                 txtNotes.BackColor = System.Drawing.ColorTranslator.FromOle(CLng(GetDefaultFormColor()))
             End If
         End Try
