@@ -36,8 +36,8 @@ Public Class frmConfirmNoteAdd
 
     Private Sub frmConfirmNoteAdd_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' Records the failing step; only step 3 is recovered, so any failure leaves the later
-        ' steps, including step 4, undone.
+        ' Records the failing step; only step 3 is recovered, and its recovery still applies
+        ' step 4; any other failure leaves the later steps undone.
         Dim intCurrentStep As Integer = 0
 
         Try
@@ -67,6 +67,7 @@ Public Class frmConfirmNoteAdd
             'reset default color 
             If intCurrentStep = 3 Then
                 Err.Clear()
+                txtNotes.ContextMenuStrip = cmsEmptyContextMenu
                 txtNotes.BackColor = ColorTranslator.FromOle(CLng(GetDefaultFormColor()))
             End If
 
