@@ -659,7 +659,7 @@ SkipRest:
 
     End Sub
 
-    Private Sub cmdNoteAddRemove_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdNoteAddRemove.MouseDown
+    Private Sub cmdNoteAddRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdNoteAddRemove.Click
 
         Try
 

@@ -213,12 +213,12 @@ Public Class NotesLinkTests
 
         NotesPaneTests.SelectMail(objMail)
         NotesPaneTests.ClickViewNotes(Sub(frm)
-                                          Raise(frm.cmdNoteAddRemove, "OnMouseDown")
+                                          frm.cmdNoteAddRemove.PerformClick()
                                           ClickMenuItem(frm.cmsAttachNotes, objNote.EntryID)
                                           m_colCaptions.Add(frm.HtmlEmailNotes.wbHTMLTextBox.Text)
                                           m_colCaptions.Add(Prop(objMail, "SSPLENEID1"))
                                           Using tmrDetach As Timer = AddinSetup.AnswerDialog(Of frmDeleteDetach)(Sub(frmRemove) frmRemove.blnOK.PerformClick())
-                                              Raise(frm.cmdNoteAddRemove, "OnMouseDown")
+                                              frm.cmdNoteAddRemove.PerformClick()
                                           End Using
                                       End Sub)
         Assert.Equal({"Dialog note", objNote.EntryID}, m_colCaptions)
