@@ -28,7 +28,7 @@ Partial Public Class TaskPane
     ''' <summary>
     ''' Number of note suggestions per page in the attach menu. Each "Show More" adds 8.
     ''' </summary>
-    Dim m_intCurMaxCount As Integer = 8
+    Dim m_intCurMaxCount As Integer = NOTES_SUGGES_COUNT
     Dim m_blnCloseAttachNotesMenu As Boolean = True
     Dim blnMS2013BugState As Boolean = False
 
@@ -521,7 +521,7 @@ Partial Public Class TaskPane
             e.Cancel = True
 
             'increase the number of items to be displayed   (note if the menu is closed down, this will revert to 8 automatically before this point
-            m_intCurMaxCount += 8
+            m_intCurMaxCount += NOTES_SUGGES_COUNT
 
             'remove the show more item (otherwise we get an IndexOutOfBounds Exception because of FlowDirection.BottomUp)
             cmsAttachNotes.Items.RemoveAt(cmsAttachNotes.Items.Count - 1)
@@ -548,7 +548,7 @@ Partial Public Class TaskPane
         Else
             ' A real close resets the page size, so the next open starts with the first 8 notes
             ' again.
-            m_intCurMaxCount = 8
+            m_intCurMaxCount = NOTES_SUGGES_COUNT
         End If
 
         'return to the default state

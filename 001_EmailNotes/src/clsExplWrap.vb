@@ -187,7 +187,7 @@ Class clsExplWrap
                         If m_objExpl.Selection.Count = 1 Then
                             ' 43 is olMail in Outlook's OlObjectClass, so meetings, tasks and
                             ' other items in a mail folder are skipped.
-                            If m_objExpl.Selection(1).class = 43 Then
+                            If m_objExpl.Selection(1).class = OLMAIL Then
                                 If Not m_Pane Is Nothing Then
                                     m_Control = CType(m_Pane.ContentControl, TaskPane)
                                     If Not m_Control Is Nothing Then
@@ -324,7 +324,7 @@ Class clsExplWrap
             ' must match "NOTESBUTTON" or "NOTESBUTTONOL2003" exactly, including case.
             strDisplayButton = GetDisplaySetting()
             If golApp.ActiveExplorer.Selection.Count = 1 Then
-                If m_objExpl.Selection(1).Class = 43 Then
+                If m_objExpl.Selection(1).Class = OLMAIL Then
                     If Not m_objMail Is Nothing Then
                         'release the previous mail item before taking the new selection
                         m_objMail = Nothing

@@ -160,7 +160,7 @@ Public Class clsLinkNotes
                                 ' example, with 10 rows, rows 9 and 10 are removed.
                                 intCount = intCount + 1
 
-                            ElseIf 8.Equals(intCount) Then
+                            ElseIf intMaxItemCount.Equals(intCount) Then
                                 ' intCount == 8
                                 '   Delete all flagged Link Notes issued by the same Sender, to 8
                                 '       i.e. exclude them from the added elements below

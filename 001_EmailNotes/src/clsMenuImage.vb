@@ -121,7 +121,7 @@ ErrHand:
       lngSubMenu = GetSubMenu(lngMenu, lMenu - 1)
 
       '   Get the status of the Menu Item
-      Dim lngState As Long = GetMenuState(lngSubMenu, lSubMenu - 1, &H400&)
+      Dim lngState As Long = GetMenuState(lngSubMenu, lSubMenu - 1, MF_BYPOSITION)
 
       '   If the Return value is checked then return True, else return False
       If lngState = 520 Then

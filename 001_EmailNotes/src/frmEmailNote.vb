@@ -27,7 +27,7 @@ Public Class frmEmailNote
     ''' This is both the page size and the running limit of suggestions shown. It is reset to 8
     ''' whenever the menu closes for any reason other than Show More.
     ''' </summary>
-    Private m_intCurMaxCount As Integer = 8
+    Private m_intCurMaxCount As Integer = NOTES_SUGGES_COUNT
     Private m_blnCloseAttachNotesMenu As Boolean = False
 
     Private alNotesList As System.Collections.ArrayList
@@ -834,7 +834,7 @@ SkipRest:
             e.Cancel = True
 
             'Add 8 extra items to list if user falicates moved to another menu
-            m_intCurMaxCount = m_intCurMaxCount + 8
+            m_intCurMaxCount = m_intCurMaxCount + NOTES_SUGGES_COUNT
 
             'Remove the "Show More" item
             cmsAttachNotes.Items.RemoveAt(cmsAttachNotes.Items.Count - 1)
@@ -865,7 +865,7 @@ SkipRest:
 
         Else
 
-            m_intCurMaxCount = 8
+            m_intCurMaxCount = NOTES_SUGGES_COUNT
 
         End If
 
