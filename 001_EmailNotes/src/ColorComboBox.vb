@@ -46,9 +46,9 @@ Public Class ColorComboBox
         Dim boxOffset As Integer
         Dim brush As SolidBrush
         Dim textBrush As SolidBrush
-        Dim txt As Integer
+        Dim intBracketStart As Integer
         Dim s As String
-        Dim e2 As Integer
+        Dim intBracketEnd As Integer
         boxOffset = e.Bounds.Bottom - e.Bounds.Top
 
         brush = New SolidBrush(Me.BackColor)
@@ -72,11 +72,11 @@ Public Class ColorComboBox
             End If
 
             s = mColors(e.Index).ToString()
-            txt = s.IndexOf("[")
-            If txt <> 0 Then
-                e2 = s.IndexOf("]")
-                If e2 > txt Then
-                    s = s.Substring(txt + 1, e2 - txt - 1)
+            intBracketStart = s.IndexOf("[")
+            If intBracketStart <> 0 Then
+                intBracketEnd = s.IndexOf("]")
+                If intBracketEnd > intBracketStart Then
+                    s = s.Substring(intBracketStart + 1, intBracketEnd - intBracketStart - 1)
                 End If
             End If
 

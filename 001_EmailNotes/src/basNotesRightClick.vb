@@ -236,7 +236,7 @@ ChangeNoteColor_Error:
         Dim strListOfRec As String
         Dim strSubject As String
         Dim strFromDate As String
-        Dim objABC As frmPrintChoice
+        Dim frmPrintScreen As frmPrintChoice
 
         logLineAdd("cmdPrint_Click", 0)
 
@@ -279,11 +279,11 @@ ChangeNoteColor_Error:
                     strFromDate = Format(CDate(strSentOn), "dd MMM yyyy")
                 End If
 
-                objABC = New frmPrintChoice
-                objABC.SetPrintProperties(strHTMLNotes, strSender, strListOfRec, strSubject, strFromDate, m_oMail)
-                objABC.ShowDialog()
-                objABC.Dispose()
-                objABC = Nothing
+                frmPrintScreen = New frmPrintChoice
+                frmPrintScreen.SetPrintProperties(strHTMLNotes, strSender, strListOfRec, strSubject, strFromDate, m_oMail)
+                frmPrintScreen.ShowDialog()
+                frmPrintScreen.Dispose()
+                frmPrintScreen = Nothing
             Else
                 MessageBox.Show("There are no notes to print.", "Print Notes - " & g_AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
