@@ -4,7 +4,7 @@ Imports Microsoft.Office.Core
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 3: the add-in connects the way Outlook loads it, with its own pieces (licence glue, ribbon
+''' The add-in connects the way Outlook loads it, with its own pieces (licence glue, ribbon
 ''' XML, notes folder) in place.
 ''' </summary>
 Public Class ConnectTests

@@ -1,7 +1,7 @@
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 4: the note editor of the task pane, HTMLTextBox.
+''' The note editor of the task pane, HTMLTextBox.
 ''' </summary>
 Public Class HTMLTextBoxTests
     Implements IClassFixture(Of AddinSetup), IDisposable

@@ -2,7 +2,7 @@ Imports OutlookHost
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 6: the Outlook stand-in program's own start (stubs/OutlookHost, no window shown) loads the
+''' The Outlook stand-in program's own start (stubs/OutlookHost, no window shown) loads the
 ''' sample mailbox and the add-in the way Outlook does, and its close saves the whole mailbox.
 ''' </summary>
 Public Class HostTests
@@ -35,7 +35,7 @@ Public Class HostTests
     End Sub
 
     ''' <summary>
-    ''' Issue 18: in a new mail's window the user types To and Subject, then a note in the window's
+    ''' In a new mail's window the user types To and Subject, then a note in the window's
     ''' pane, goes back to the mail's text and sends: the note carries the subject the window showed.
     ''' </summary>
     <Fact>
@@ -75,7 +75,7 @@ Public Class HostTests
     End Sub
 
     ''' <summary>
-    ''' Issue 23: a note typed in the explorer's pane on a mail without one, then the main window
+    ''' A note typed in the explorer's pane on a mail without one, then the main window
     ''' closed at once: the mailbox it saves holds the note as that mail's note.
     ''' </summary>
     <Fact>

@@ -1,7 +1,7 @@
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 12: the links between mails and notes kept up as mails are moved, copied, deleted and sent.
+''' The links between mails and notes kept up as mails are moved, copied, deleted and sent.
 ''' </summary>
 Public Class LinkUpkeepTests
     Implements IClassFixture(Of AddinSetup)

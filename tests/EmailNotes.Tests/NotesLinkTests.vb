@@ -4,7 +4,7 @@ Imports OutlookHost
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 9, jobs 5-8: linking a mail to an existing note (the ADD button and its suggestions,
+''' Linking a mail to an existing note (the ADD button and its suggestions,
 ''' auto-linking on selection with its prompt), unlinking and deleting a note, collapsing, resizing
 ''' and hiding the pane, and the pane of an opened mail. The explorer's pane is docked in a window,
 ''' as the host docks it.

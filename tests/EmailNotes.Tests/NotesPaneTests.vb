@@ -4,7 +4,7 @@ Imports OutlookHost
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 9, jobs 1-4: the selected mail's note in the explorer's task pane, writing it there, the
+''' The selected mail's note in the explorer's task pane, writing it there, the
 ''' note dialog (frmEmailNote) from the ribbon, and the note tools. One test restarts Outlook, so
 ''' every test takes Outlook and the add-in from the host (g_objApp, g_objConnect).
 ''' </summary>
@@ -250,7 +250,7 @@ Public Class NotesPaneTests
     End Function
 
     ''' <summary>
-    ''' Issue 17, 1 and 2: a note typed in the pane, saved when the list is clicked, then added to
+    ''' A note typed in the pane, saved when the list is clicked, then added to
     ''' and saved the same way: the one note holds both (saving the new note moves it out of the
     ''' Inbox the explorer shows, which must not release the selected mail).
     ''' </summary>
@@ -282,7 +282,7 @@ Public Class NotesPaneTests
     End Sub
 
     ''' <summary>
-    ''' Issue 22: the first click into the pane on a mail without a note, a note typed, then the date
+    ''' The first click into the pane on a mail without a note, a note typed, then the date
     ''' button, which takes the focus as it is clicked: the typed note stays, followed by the date.
     ''' </summary>
     <Fact>
@@ -306,7 +306,7 @@ Public Class NotesPaneTests
     End Sub
 
     ''' <summary>
-    ''' Issue 17, 3: Add Notes, type, Save; the explorer, active again when the dialog goes, shows the
+    ''' Add Notes, type, Save; the explorer, active again when the dialog goes, shows the
     ''' note in its pane.
     ''' </summary>
     <Fact>
@@ -324,7 +324,7 @@ Public Class NotesPaneTests
     End Sub
 
     ''' <summary>
-    ''' Issue 17, 4: a colour alone, from the pane's note menu, is saved and shown again after
+    ''' A colour alone, from the pane's note menu, is saved and shown again after
     ''' selecting the mail again; so is a colour alone saved in the note dialog.
     ''' </summary>
     <Fact>

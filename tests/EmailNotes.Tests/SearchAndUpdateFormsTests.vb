@@ -1,7 +1,7 @@
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 5: the search screen frmSearch and the update prompt frmConfirmCheckUpdate.
+''' The search screen frmSearch and the update prompt frmConfirmCheckUpdate.
 ''' </summary>
 Public Class SearchAndUpdateFormsTests
     Implements IClassFixture(Of AddinSetup)

@@ -2,7 +2,7 @@ Imports Microsoft.Office.Core
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 10: search, print, reply / reply all / forward with notes, ordinary responses, copy note
+''' Search, print, reply / reply all / forward with notes, ordinary responses, copy note
 ''' to clipboard and the EmailNotes view column, through the add-in's callbacks and the events the
 ''' host raises.
 ''' </summary>

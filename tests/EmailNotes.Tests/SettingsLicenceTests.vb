@@ -2,7 +2,7 @@ Imports OutlookHost
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Issue 11: settings, help, about, contact support, buy, the trial and register screens and the
+''' Settings, help, about, contact support, buy, the trial and register screens and the
 ''' update check, through the ribbon callbacks of the running add-in.
 ''' </summary>
 Public Class SettingsLicenceTests
@@ -285,7 +285,7 @@ Public Class SettingsLicenceTests
 End Class
 
 ''' <summary>
-''' Issue 11, the jobs of Outlook's start and close: each test starts Outlook through the host on a
+''' The jobs of Outlook's start and close: each test starts Outlook through the host on a
 ''' fresh profile and closes it.
 ''' </summary>
 Public Class StartupSettingsTests
