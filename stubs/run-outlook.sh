@@ -9,7 +9,7 @@ cd "$(dirname "$0")/.."
 HOST=stubs/OutlookHost/bin/Debug/net48/OutlookHost.exe
 WEB=stubs/WebServer/bin/Debug/net48/WebServer.exe
 
-if [ ! -f "$HOST" ] || [ -n "$(find 001_EmailNotes/src 002_CyteLor/src stubs/OutlookStandIn stubs/OutlookHost stubs/WebServer stubs/win32 \
+if [ ! -f "$HOST" ] || [ -n "$(find EmailNotes/src CyteLor/src stubs/OutlookStandIn stubs/OutlookHost stubs/WebServer stubs/win32 \
       -newer "$HOST" -type f -not -path '*/bin/*' -not -path '*/obj/*' | head -n 1)" ]; then
   dotnet build stubs/OutlookHost/OutlookHost.vbproj
 fi
