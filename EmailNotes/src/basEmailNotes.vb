@@ -1503,12 +1503,10 @@ CheckIfFolderHasUserProperty_Error:
             If Not strFileName = "" Then
 
                 oRdoMailItem.SaveAs(strTempFolder & "\" & strFileName & ".html", 5)
-                stremailhtml = ReadFile(strTempFolder & "\" & strFileName & ".html")
 
             Else
 
                 oRdoMailItem.SaveAs(strTempFolder & "\SearchEN HTML Preview.html", 5)
-                stremailhtml = ReadFile(strTempFolder & "\SearchEN HTML Preview.html")
 
             End If
             stremailhtml = oMailItem.HTMLBody
@@ -1746,15 +1744,6 @@ GetHTMLFileENSearch_Exit:
         Email = Nothing
 
         Return sEmailhtml
-    End Function
-
-    Public Function ReadFile(ByVal filename As String) As String
-        If (System.IO.File.Exists(filename)) Then
-            Return System.IO.File.ReadAllText(filename)
-        Else
-            Return ""
-        End If
-
     End Function
 
     Private Function AttachmentFileName(ByVal strName As String) As String
