@@ -447,7 +447,6 @@ Module basRegistryKeysEN
             ' DeleteValue throws if DisableTNEF is absent, so turning TNEF on when it is already
             ' on returns False.
             MyRegKey.DeleteValue("DisableTNEF")
-            MyRegKey.Close()
             Return True
         Catch ex As Exception
             Return False
