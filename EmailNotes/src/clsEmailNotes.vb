@@ -1869,9 +1869,6 @@ L1:
                     oPost = golApp.GetNamespace("MAPI").GetItemFromID(vsfrmConfirmAutoAddPrompt.strNoteEID)
                 End If
 
-                vsfrmConfirmAutoAddPrompt.Dispose()
-                vsfrmConfirmAutoAddPrompt = Nothing
-
                 ' Settings changed in the dialog are stored only for condition 1.
                 If blnFlagSaveToReg.Equals(True) And _
                    intNCondition.Equals(1) Then
@@ -1890,8 +1887,6 @@ L1:
 
         Catch ex As Exception
             Err.Clear()
-            If vsfrmConfirmAutoAddPrompt IsNot Nothing Then vsfrmConfirmAutoAddPrompt.Dispose()
-            vsfrmConfirmAutoAddPrompt = Nothing
             dblReturnProceed = False
 
         Finally
@@ -1905,6 +1900,7 @@ L1:
                 strEmailENLstDt = oMail.EntryID
             End If
 
+            If vsfrmConfirmAutoAddPrompt IsNot Nothing Then vsfrmConfirmAutoAddPrompt.Dispose()
             vsfrmConfirmAutoAddPrompt = Nothing
             tblSubjAndEmail_Subj = Nothing
             tblEmail = Nothing
