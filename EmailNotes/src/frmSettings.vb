@@ -589,9 +589,6 @@ frmSettings_Load_Error:
         optPrintUsingBrowser.Checked = True
         optPrompt.Checked = True
         chkNoSearch.Checked = False
-        ' Unlike the other defaults, which only set controls for cmdOK to save, this writes to the
-        ' registry at once. Cancel does not undo it, and cmdOK then reads False as the old value.
-        SaveSearchNotes(False)
 
         Exit Sub
 

@@ -88,6 +88,14 @@ Public Class SettingsLicenceTests
         Assert.Contains("font-size:14.0pt;" & vbNewLine & "   font-family:""" & strFont & """", GetEmptyHTMLNote(False))
         Assert.Contains("bgcolor='#D0F7F4'", GetEmptyHTMLNote(False))
         Assert.NotEqual("", m_Setup.Connect.GetCustomUI("Microsoft.Outlook.Mail.Read") & "")
+        ' Restore Defaults and then Cancel keep what was saved.
+        Using tmrUser As Timer = AddinSetup.AnswerDialog(Of frmSettings)(Sub(frm)
+                                                                             frm.cmdRestoreDefaults.PerformClick()
+                                                                             frm.cmdCancel.PerformClick()
+                                                                         End Sub)
+            m_Setup.Connect.cbbENSettings_Click(Nothing)
+        End Using
+        Assert.True(GetSearchNotes())
         Using tmrRestart As Timer = AnswerMsgBoxes("Cancel", m_colCaptions), tmrUser As Timer = AddinSetup.AnswerDialog(Of frmSettings)(
             Sub(frm)
                 strShown = String.Join("|", frm.cboFont.Text, frm.cboSize.Text, frm.cboColor.Text, frm.optAutoLinkYes.Checked, frm.chkAutoLinkPrompt.Checked, frm.optDispButton.Checked, frm.cboDateFormat.Text, frm.optPrintUsingWord.Checked, frm.chkGroupNotes.Checked, frm.chkNoSearch.Checked)
