@@ -24,7 +24,7 @@ Module basRegistry
 
     Public Declare Function OSRegCreateKey Lib "advapi32" Alias "RegCreateKeyA" (ByVal hkey As Integer, ByVal lpszSubKey As String, ByVal phkResult As Integer) As Integer
 
-    Public Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As IntPtr, ByVal dwIndex As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.AnsiBStr)> ByRef lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As System.Text.StringBuilder, ByRef lpcbData As Integer) As Integer
+    Public Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As IntPtr, ByVal dwIndex As Integer, ByRef lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As Byte, ByRef lpcbData As Integer) As Integer
 
     Private Const ERROR_SUCCESS As Long = 0
 
@@ -163,7 +163,7 @@ GetKeyError:    ' Cleanup after an error has occurred.
         Dim value_num As Long
         Dim value_name As String
         Dim name_length As Long
-        Dim bData(1023) As System.Text.StringBuilder
+        Dim bData(1024) As Byte
         Dim object_count As Integer
         Dim key_names As Microsoft.VisualBasic.Collection
         Dim key_handles As Microsoft.VisualBasic.Collection
